@@ -60,7 +60,7 @@ Partial Public Class VelroTro
     ''' </summary>
     Public Declare Function getbuf Lib "ToBlankWhite.dll" (ByVal buf() As Byte, ByVal ptr As IntPtr, ByVal w As Integer, ByVal h As Integer) As Integer
     Public Declare Function getbuf Lib "KHCAPDLL.dll" (ByVal size As Integer) As IntPtr
-    Public Declare Function getptr Lib "ToBlankWhite.dll" (ByVal status() As Byte) As Integer
+    Public Declare Function getptr Lib "ToBlankWhite.dll" (ByVal status() As Byte) As IntPtr
     Public Declare Function GetTickCount Lib "kernel32.dll" () As Integer
     Public Declare Function ImageInsert Lib "ImageBinarization.dll" (ByVal ptr As IntPtr, ByVal obuf() As Byte, ByVal w As Integer, ByVal h As Integer, ByVal w2 As Integer, ByVal h2 As Integer) As Integer
     Public Declare Function SelectObject Lib "Gdi32.dll" (ByVal dc As IntPtr, ByVal Obj As IntPtr) As IntPtr

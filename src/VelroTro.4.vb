@@ -397,7 +397,7 @@ Partial Public Class VelroTro
                 WritePrivateProfileString("SET", "Alpa", Config.alpa, sBuffer)
             End If
 
-            If GetPrivateProfileString("SET", "isDelBackCol", "", ch, Len(ch), sBuffer) Then
+            If GetPrivateProfileString("SET", "DelBackCol", "", ch, Len(ch), sBuffer) Then
                 iValue = Strings.Left(ch, InStr(ch, " ") - 1)
                 ' Only the exact strings "True" and "False" change the flag. Any other text leaves
                 ' isDelBackCol at its current value.
@@ -405,7 +405,7 @@ Partial Public Class VelroTro
                 If iValue = "False" Then Config.isDelBackCol = False
             Else
                 Config.isDelBackCol = False
-                WritePrivateProfileString("SET", "isDelBackCol", Config.isDelBackCol, sBuffer)
+                WritePrivateProfileString("SET", "DelBackCol", Config.isDelBackCol, sBuffer)
             End If
 
             If GetPrivateProfileString("SET", "ResolutionStr", "", ch, Len(ch), sBuffer) Then

@@ -360,6 +360,7 @@ Partial Public Class VelroTro
         If RadioButton1比1.Checked Then
             ' print_type 3 selects true-size printing.
             print_type = 3
+            Config.PrintType = print_type
         End If
     End Sub
 
@@ -419,6 +420,7 @@ Partial Public Class VelroTro
         If RadioButton缩放.Checked Then
             ' print_type 2 selects stretch-to-page printing.
             print_type = 2
+            Config.PrintType = print_type
         End If
     End Sub
 

@@ -612,7 +612,7 @@ Partial Public Class VelroTro
                 isCut = False
                 Cursor = Cursors.Default
                 If Not bm_缓存 Is Nothing Then bm_缓存.Dispose()
-                bm_缓存 = New Bitmap(图片宽度 / 4, 图片高度 / 4)  '为了获取图片的缩略图而不造成图象质量的损失
+                bm_缓存 = New Bitmap(图片宽度 \ 4, 图片高度 \ 4)  '为了获取图片的缩略图而不造成图象质量的损失
             Else
                 isCut = True
                 If Not bm_缓存 Is Nothing Then bm_缓存.Dispose()

@@ -557,7 +557,7 @@ Partial Public Class VelroTro
         Try
             Dim b As Bitmap = GenThumbnail(FB)
             ImageList1.Images.Add(b)
-            If Config.命名方式 = 5 Then filename = Replace(BarCodeStr, 当前日期 & "\", "")
+            If Config.命名方式 = 5 Then filename = Replace(filename, 当前日期 & "\", "")
             ListView1.Items.Add(filename, ListView1.Items.Count)
             ' The item's Name holds the full path that open, copy and print use; Text is only the
             ' display name.

@@ -1,0 +1,119 @@
+Imports System.Reflection
+Imports System.Threading
+
+''' <summary>
+''' Starts the program's main window once, through its own start-up, on its own UI thread, with the
+''' home folder of test.runsettings emptied first. Message boxes and the name and password dialogs
+''' are answered by a timer on that thread: their texts go to Messages, typed text comes from Answers.
+''' </summary>
+Public Class AppFixture
+    Implements IDisposable
+
+    Public Shared ReadOnly Home As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+    Public ReadOnly Messages As New List(Of String)
+    Public ReadOnly Answers As New Queue(Of String)
+    Public Form As Global.VelroTro.VelroTro
+    ' What the start showed: the messages and the main camera list, and whether a camera opened.
+    Public ReadOnly StartIni As String
+    Public ReadOnly StartMessages As List(Of String)
+    Public ReadOnly StartCameras As List(Of String)
+    Public ReadOnly StartOpened As Boolean
+    Private ReadOnly ui As Thread
+
+    Public Sub New()
+        If Not Home.Contains("velrotro-tests") Then Throw New InvalidOperationException("run with test.runsettings (HOME " & Home & ")")
+        For Each entry In Directory.GetFileSystemEntries(Path.GetDirectoryName(Home), Path.GetFileName(Home) & "*")
+            If Directory.Exists(entry) Then Directory.Delete(entry, True) Else File.Delete(entry)
+        Next
+        Directory.CreateDirectory(Home)
+        Dim shown As New ManualResetEvent(False)
+        ui = New Thread(Sub()
+                            Form = Global.VelroTro.My.MyProject.Forms.VelroTro
+                            AddHandler Form.Shown, Sub() shown.Set()
+                            Dim answerer As New System.Windows.Forms.Timer With {.Interval = 50, .Enabled = True}
+                            AddHandler answerer.Tick, AddressOf AnswerDialogs
+                            Application.Run(Form)
+                        End Sub)
+        ui.IsBackground = True
+        ui.SetApartmentState(ApartmentState.STA)
+        ui.Start()
+        If Not shown.WaitOne(60000) Then Throw New TimeoutException("main window")
+        ' The device poll runs every second: the first tick lists the cameras and refuses them.
+        WaitFor(Function() Messages.Count > 0)
+        Thread.Sleep(2500)
+        StartIni = File.ReadAllText(Home & "\RalretraOFFICESET.ini")
+        StartMessages = Messages.ToList()
+        StartCameras = OnUi(Function() Form.ComboBox主摄像头.Items.Cast(Of String).ToList())
+        StartOpened = CBool(Field("isOpenMainCam"))
+    End Sub
+
+    Private Sub AnswerDialogs(sender As Object, e As EventArgs)
+        For Each open As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If open.GetType().Name = "MessageBoxForm" Then
+                SyncLock Messages
+                    Messages.Add(CStr(open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(open)))
+                End SyncLock
+                open.Close()
+            ElseIf (TypeOf open Is Global.VelroTro.InputFileName OrElse TypeOf open Is Global.VelroTro.InputPassword) AndAlso open.Visible Then
+                open.Controls("TextBox1").Text = If(Answers.Count > 0, Answers.Dequeue(), "")
+                open.DialogResult = DialogResult.OK
+            End If
+        Next
+    End Sub
+
+    Public Sub OnUi(action As Action)
+        Form.Invoke(action)
+    End Sub
+
+    Public Function OnUi(Of T)(func As Func(Of T)) As T
+        Return CType(Form.Invoke(func), T)
+    End Function
+
+    ''' <summary>A member of the main window that the tests reach past its protection.</summary>
+    Public Function Field(name As String) As Object
+        Return OnUi(Function() GetType(Global.VelroTro.VelroTro).GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(Form))
+    End Function
+
+    Public Sub SetField(name As String, value As Object)
+        OnUi(Sub() GetType(Global.VelroTro.VelroTro).GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).SetValue(Form, value))
+    End Sub
+
+    Public Function [Call](name As String, ParamArray args() As Object) As Object
+        Return OnUi(Function() GetType(Global.VelroTro.VelroTro).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(Form, args))
+    End Function
+
+    Public Shared Sub WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 30)
+        Dim until As Date = Now.AddSeconds(seconds)
+        While Not condition()
+            If Now > until Then Throw New TimeoutException()
+            Thread.Sleep(50)
+        End While
+    End Sub
+
+    ''' <summary>
+    ''' Opens the main camera (device 0 at width*height) the way the program does once the device
+    ''' check has passed: the device's resolution list, then 打开主摄像头 and Get_Set_Ctr.
+    ''' </summary>
+    Public Sub OpenBehindCheck(width As Integer, height As Integer)
+        OnUi(Sub()
+                 Form.Timer_CheckDev.Enabled = False
+                 Form.ComboBox主摄像头.SelectedIndex = 0
+                 Form.CheckPix_ChangeMainCam()
+                 Form.ComboBox主头分辨率.SelectedItem = width & "*" & height
+             End Sub)
+        [Call]("打开主摄像头", Nothing, EventArgs.Empty)
+        [Call]("Get_Set_Ctr")
+        SetField("isComboboxchange1", True)
+        WaitFor(Function() Field("bufo") <> IntPtr.Zero AndAlso CBool(Field("goflag")))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        OnUi(Sub() Form.Close())
+        ui.Join(20000)
+    End Sub
+End Class
+
+<CollectionDefinition("app")>
+Public Class AppCollection
+    Implements ICollectionFixture(Of AppFixture)
+End Class
