@@ -21,7 +21,7 @@ Public Class AppFixture
     Private ReadOnly ui As Thread
 
     Public Sub New()
-        If Not Home.Contains("velrotro-tests") Then Throw New InvalidOperationException("run with test.runsettings (HOME " & Home & ")")
+        If Not Home.Contains("velrotro-tests") Then Throw New InvalidOperationException("run with the test project's test.runsettings (HOME " & Home & ")")
         For Each entry In Directory.GetFileSystemEntries(Path.GetDirectoryName(Home), Path.GetFileName(Home) & "*")
             If Directory.Exists(entry) Then Directory.Delete(entry, True) Else File.Delete(entry)
         Next
@@ -95,6 +95,9 @@ Public Class AppFixture
     ''' check has passed: the device's resolution list, then 打开主摄像头 and Get_Set_Ctr.
     ''' </summary>
     Public Sub OpenBehindCheck(width As Integer, height As Integer)
+        If CBool(Field("isOpenMainCam")) AndAlso CInt(Field("ImgWidth")) = width AndAlso CInt(Field("ImgHeight")) = height Then Exit Sub
+        ' As while the program fills the lists, so that choosing in them does not reopen the device.
+        SetField("isComboboxchange1", False)
         OnUi(Sub()
                  Form.Timer_CheckDev.Enabled = False
                  Form.ComboBox主摄像头.SelectedIndex = 0
@@ -105,6 +108,17 @@ Public Class AppFixture
         [Call]("Get_Set_Ctr")
         SetField("isComboboxchange1", True)
         WaitFor(Function() Field("bufo") <> IntPtr.Zero AndAlso CBool(Field("goflag")))
+    End Sub
+
+    ''' <summary>
+    ''' Waits until 主头处理 has handled count more frames (each makes a new bm); the first may have
+    ''' left the device before the change the test just made.
+    ''' </summary>
+    Public Sub NextFrames(count As Integer)
+        For i As Integer = 1 To count
+            Dim seen As Object = Field("bm")
+            WaitFor(Function() Field("bm") IsNot seen)
+        Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -1,0 +1,82 @@
+<Collection("app")>
+Public Class PreviewTests
+    Private ReadOnly app As AppFixture
+
+    Public Sub New(app As AppFixture)
+        Me.app = app
+        app.OpenBehindCheck(1280, 960)
+    End Sub
+
+    ''' <summary>Panel11 as it shows on the screen after the next frames.</summary>
+    Private Function Preview() As Bitmap
+        app.NextFrames(2)
+        Return app.OnUi(Function()
+                            Dim shot As New Bitmap(app.Form.Panel11.ClientSize.Width, app.Form.Panel11.ClientSize.Height)
+                            Using g As Graphics = Graphics.FromImage(shot)
+                                g.CopyFromScreen(app.Form.Panel11.PointToScreen(Point.Empty), Point.Empty, shot.Size)
+                            End Using
+                            Return shot
+                        End Function)
+    End Function
+
+    ''' <summary>The box of the preview that holds picture rather than the panel's background.</summary>
+    Private Shared Function PictureBox(bmp As Bitmap) As Rectangle
+        Dim data = bmp.LockBits(New Rectangle(Point.Empty, bmp.Size), Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format32bppArgb)
+        Dim pixels(bmp.Width * bmp.Height - 1) As Integer
+        Runtime.InteropServices.Marshal.Copy(data.Scan0, pixels, 0, pixels.Length)
+        bmp.UnlockBits(data)
+        Dim left = bmp.Width, top = bmp.Height, right = -1, bottom = -1
+        For y = 0 To bmp.Height - 1
+            For x = 0 To bmp.Width - 1
+                If pixels(y * bmp.Width + x) <> Color.FromArgb(250, 250, 250).ToArgb() Then
+                    left = Math.Min(left, x) : right = Math.Max(right, x) : top = Math.Min(top, y) : bottom = Math.Max(bottom, y)
+                End If
+            Next
+        Next
+        Return Rectangle.FromLTRB(left, top, right + 1, bottom + 1)
+    End Function
+
+    <Fact>
+    Public Sub MainCameraPictureShowsInPanel11()
+        Dim bmp As Bitmap = Preview()
+        Dim box As Rectangle = PictureBox(bmp)
+        Assert.True(box.Width > bmp.Width * 0.9, "the picture fills the panel's width")
+        Assert.True(bmp.GetPixel(box.X + box.Width \ 2, box.Y + box.Height \ 2).GetBrightness() > 0.5, "the page lies in the middle")
+        Assert.True(bmp.GetPixel(box.X + 3, box.Y + 3).GetBrightness() < 0.5, "the desk around it")
+    End Sub
+
+    <Fact>
+    Public Sub ZoomButtonsChangeTheScaleAndFitAndActualPixelsSetIt()
+        app.OnUi(Sub() app.Form.ToolStripButton适合大小.PerformClick())
+        Dim fit As Integer = app.Field("放大倍数")
+        Dim fitted As Rectangle = PictureBox(Preview())
+        app.OnUi(Sub() app.Form.ToolStripButton放大.PerformClick())
+        Assert.Equal(fit + 2, app.Field("放大倍数"))
+        app.OnUi(Sub() app.Form.ToolStripButton缩小.PerformClick())
+        app.OnUi(Sub() app.Form.ToolStripButton缩小.PerformClick())
+        Assert.Equal(fit, app.Field("放大倍数"))
+        app.OnUi(Sub() app.Form.ToolStripButton实际像素.PerformClick())
+        Assert.Equal(100, app.Field("放大倍数"))
+        ' At actual size the 1280*960 picture overflows the panel on both sides.
+        Dim actual As Bitmap = Preview()
+        Assert.Equal(New Rectangle(0, 0, actual.Width, actual.Height), PictureBox(actual))
+        app.OnUi(Sub() app.Form.ToolStripButton适合大小.PerformClick())
+        Assert.Equal(fitted, PictureBox(Preview()))
+    End Sub
+
+    <Fact>
+    Public Sub RotatingTurnsThePictureAQuarterEachStep()
+        app.OnUi(Sub() app.Form.ToolStripButton适合大小.PerformClick())
+        Dim wide As Rectangle = PictureBox(Preview())
+        Assert.True(wide.Width > wide.Height)
+        app.OnUi(Sub() app.Form.ToolStripButton右旋.PerformClick())
+        app.OnUi(Sub() app.Form.ToolStripButton适合大小.PerformClick())
+        Assert.Equal(90, app.Field("翻转角度"))
+        Dim tall As Rectangle = PictureBox(Preview())
+        Assert.True(tall.Height > tall.Width)
+        app.OnUi(Sub() app.Form.ToolStripButton左旋.PerformClick())
+        app.OnUi(Sub() app.Form.ToolStripButton适合大小.PerformClick())
+        Assert.Equal(0, app.Field("翻转角度"))
+        Assert.Equal(wide, PictureBox(Preview()))
+    End Sub
+End Class
