@@ -2,11 +2,13 @@
  * keeps 24-bit pixels in 32 bits, so a Format24bppRgb bitmap over the caller's memory with 3 bytes
  * a pixel (as the program's frames are) is read wrongly and breaks every Graphics it is drawn on.
  * GdipCreateBitmapFromScan0 here makes such a bitmap with its own memory and copies the caller's
- * pixels in. Mono opens libgdiplus by its full path, so dlopen is wrapped: a request for libgdiplus
+ * pixels in. Its JPEG encoder also leaves the resolution out of the file, so GdipSaveImageToFile
+ * writes the image's resolution into the JFIF header afterwards. Mono opens libgdiplus by its full path, so dlopen is wrapped: a request for libgdiplus
  * opens this library, whose symbols are searched first and which needs libgdiplus itself, where
  * every other call goes on. */
 #define _GNU_SOURCE
 #include <dlfcn.h>
+#include <stdio.h>
 #include <string.h>
 
 #define PixelFormat24bppRGB 0x00021808
@@ -14,6 +16,9 @@
 
 typedef void *(*dlopen_fn)(const char *, int);
 typedef int (*create_fn)(int, int, int, int, unsigned char *, void **);
+typedef int (*save_fn)(void *, const unsigned short *, const void *, const void *);
+int GdipGetImageHorizontalResolution(void *image, float *resolution);
+int GdipGetImageVerticalResolution(void *image, float *resolution);
 int GdipBitmapLockBits(void *bitmap, const int *rect, unsigned int flags, int format, void *data);
 int GdipBitmapUnlockBits(void *bitmap, void *data);
 
@@ -33,6 +38,36 @@ int GdipCreateBitmapFromScan0(int width, int height, int stride, int format, uns
     if (status != 0) return status;
     for (int y = 0; y < height; y++) memcpy(data.f.scan0 + (size_t)y * data.f.stride, scan0 + (size_t)y * stride, (size_t)width * 3);
     return GdipBitmapUnlockBits(*bitmap, &data);
+}
+
+int GdipSaveImageToFile(void *image, const unsigned short *file, const void *encoder, const void *params)
+{
+    static save_fn real;
+    if (!real) real = (save_fn)dlsym(RTLD_NEXT, "GdipSaveImageToFile");
+    int status = real(image, file, encoder, params);
+    char path[4096];
+    size_t n = 0;
+    for (; *file && n < sizeof path - 4; file++) { /* UTF-16 to UTF-8 */
+        unsigned int c = *file;
+        if (c >= 0xD800 && c < 0xDC00 && file[1] >= 0xDC00 && file[1] < 0xE000) c = 0x10000 + ((c - 0xD800) << 10) + (*++file - 0xDC00);
+        if (c < 0x80) path[n++] = (char)c;
+        else if (c < 0x800) { path[n++] = (char)(0xC0 | c >> 6); path[n++] = (char)(0x80 | (c & 0x3F)); }
+        else if (c < 0x10000) { path[n++] = (char)(0xE0 | c >> 12); path[n++] = (char)(0x80 | (c >> 6 & 0x3F)); path[n++] = (char)(0x80 | (c & 0x3F)); }
+        else { path[n++] = (char)(0xF0 | c >> 18); path[n++] = (char)(0x80 | (c >> 12 & 0x3F)); path[n++] = (char)(0x80 | (c >> 6 & 0x3F)); path[n++] = (char)(0x80 | (c & 0x3F)); }
+    }
+    path[n] = 0;
+    unsigned char h[18];
+    float x = 0, y = 0;
+    FILE *f = status == 0 ? fopen(path, "r+b") : NULL;
+    if (!f) return status;
+    if (fread(h, 1, 18, f) == 18 && h[0] == 0xFF && h[1] == 0xD8 && h[2] == 0xFF && h[3] == 0xE0 && !memcmp(h + 6, "JFIF", 5) &&
+        GdipGetImageHorizontalResolution(image, &x) == 0 && GdipGetImageVerticalResolution(image, &y) == 0 && x >= 1 && y >= 1) {
+        unsigned char density[5] = {1, (int)(x + 0.5f) >> 8, (int)(x + 0.5f) & 0xFF, (int)(y + 0.5f) >> 8, (int)(y + 0.5f) & 0xFF};
+        fseek(f, 13, SEEK_SET);
+        fwrite(density, 1, 5, f);
+    }
+    fclose(f);
+    return status;
 }
 
 void *dlopen(const char *name, int flags)

@@ -121,6 +121,26 @@ Public Class AppFixture
         Next
     End Sub
 
+    ''' <summary>
+    ''' Presses 拍 照 and waits for the capture to reach the file list; returns the saved file's path.
+    ''' </summary>
+    Public Function Capture() As String
+        Dim count As Integer = OnUi(Function() Form.ListView1.Items.Count)
+        OnUi(Sub() Form.Button主头拍照.PerformClick())
+        WaitFor(Function() OnUi(Function() Form.ListView1.Items.Count) > count)
+        Return OnUi(Function() Form.ListView1.Items(Form.ListView1.Items.Count - 1).Name)
+    End Function
+
+    ''' <summary>The save choices back to the defaults of a first start.</summary>
+    Public Sub DefaultSaveChoices()
+        OnUi(Sub()
+                 Form.ComboBox文件类型.SelectedIndex = 1
+                 Form.ComboBox颜色格式.SelectedIndex = 0
+                 Form.RadioButton1.Checked = True
+                 Form.TextBox命名.Text = "IMG"
+             End Sub)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         OnUi(Sub() Form.Close())
         ui.Join(20000)

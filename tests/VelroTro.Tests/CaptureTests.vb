@@ -1,0 +1,117 @@
+Imports System.Drawing.Imaging
+
+<Collection("app")>
+Public Class CaptureTests
+    Implements IDisposable
+    Private ReadOnly app As AppFixture
+
+    Public Sub New(app As AppFixture)
+        Me.app = app
+        app.OpenBehindCheck(1280, 960)
+        app.DefaultSaveChoices()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        app.DefaultSaveChoices()
+    End Sub
+
+    ''' <summary>The camera's picture: the page in the middle, the desk in the corner.</summary>
+    Private Shared Sub AssertCameraPicture(path As String, Optional width As Integer = 1280, Optional height As Integer = 960)
+        Using img As New Bitmap(path)
+            Assert.Equal(New Size(width, height), img.Size)
+            Assert.True(img.GetPixel(width \ 2, height \ 2 - 15).GetBrightness() > 0.7, "page")
+            Assert.True(img.GetPixel(10, 10).GetBrightness() < 0.4, "desk")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CaptureSavesTheCameraPictureUnderTheNextNumberWithTheDpiOfTheBoxes()
+        app.OnUi(Sub()
+                     app.Form.TextBox后缀.Text = "0041"
+                     app.Form.TextBoxXDPI.Text = "300"
+                     app.Form.TextBoxYDPI.Text = "150"
+                 End Sub)
+        Dim path As String = app.Capture()
+        Assert.Equal(AppFixture.Home & "\MyIMG\IMG_0041.jpg", path)
+        Assert.Equal("IMG_0041.jpg", app.OnUi(Function() app.Form.ListView1.Items(app.Form.ListView1.Items.Count - 1).Text))
+        AssertCameraPicture(path)
+        Using img As New Bitmap(path)
+            Assert.Equal(300.0F, img.HorizontalResolution)
+            Assert.Equal(150.0F, img.VerticalResolution)
+        End Using
+        Assert.Equal("0042", app.OnUi(Function() app.Form.TextBox后缀.Text))
+        app.OnUi(Sub()
+                     app.Form.TextBoxXDPI.Text = "215"
+                     app.Form.TextBoxYDPI.Text = "215"
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EachFileTypeWritesItsFormat()
+        Dim formats = {ImageFormat.Bmp, ImageFormat.Jpeg, ImageFormat.Tiff, Nothing, ImageFormat.Png, ImageFormat.Gif}
+        For index As Integer = 0 To 5
+            Dim i As Integer = index
+            app.OnUi(Sub() app.Form.ComboBox文件类型.SelectedIndex = i)
+            Dim path As String = app.Capture()
+            Assert.EndsWith("." & {"bmp", "jpg", "tif", "pdf", "png", "gif"}(i), path)
+            If formats(i) Is Nothing Then
+                Using pdf = PdfSharp.Pdf.IO.PdfReader.Open(path, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import)
+                    Assert.Equal(1, pdf.PageCount)
+                    ' 1280*960 pixels at the 215 dpi of the settings, in points.
+                    Assert.Equal(1280 * 72 / 215, pdf.Pages(0).Width.Point, 0)
+                End Using
+            Else
+                Using img As Image = Image.FromFile(path)
+                    Assert.Equal(formats(i).Guid, img.RawFormat.Guid)
+                End Using
+                AssertCameraPicture(path)
+            End If
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub GreyAndBlackAndWhiteSaveEightBitPictures()
+        app.OnUi(Sub()
+                     app.Form.ComboBox文件类型.SelectedIndex = 4
+                     app.Form.ComboBox颜色格式.SelectedIndex = 1
+                 End Sub)
+        Dim grey As String = app.Capture()
+        app.OnUi(Sub() app.Form.ComboBox颜色格式.SelectedIndex = 2)
+        Dim blackWhite As String = app.Capture()
+        AssertCameraPicture(grey)
+        AssertCameraPicture(blackWhite)
+        Using img As New Bitmap(grey)
+            Dim c As Color = img.GetPixel(10, 10)
+            Assert.True(c.R = c.G AndAlso c.G = c.B AndAlso c.R > 0 AndAlso c.R < 255, "grey desk")
+        End Using
+        Using img As New Bitmap(blackWhite)
+            Assert.Equal(Color.Black.ToArgb(), img.GetPixel(10, 10).ToArgb())
+            Assert.Equal(Color.White.ToArgb(), img.GetPixel(640, 465).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NamingModesNameTheFiles()
+        Dim today As String = Format(Now, "yyyy-MM-dd")
+        app.OnUi(Sub() app.Form.RadioButton2.Checked = True)
+        Assert.Matches("\\MyIMG\\20\d{12}\.jpg$", app.Capture())
+        ' No barcode on the page: the time.
+        app.OnUi(Sub() app.Form.RadioButton3.Checked = True)
+        Assert.Matches("\\MyIMG\\20\d{12}\.jpg$", app.Capture())
+        app.Answers.Enqueue("contract-7")
+        app.OnUi(Sub() app.Form.RadioButton4.Checked = True)
+        Assert.EndsWith("\MyIMG\contract-7.jpg", app.Capture())
+        app.OnUi(Sub() app.Form.RadioButton5.Checked = True)
+        Dim inFolder As String = app.Capture()
+        Assert.Matches("\\MyIMG\\" & today & "\\20\d{12}\.jpg$", inFolder)
+        Assert.True(File.Exists(inFolder))
+        Assert.Matches("^20\d{12}\.jpg$", app.OnUi(Function() app.Form.ListView1.Items(app.Form.ListView1.Items.Count - 1).Text))
+        ' An empty prefix leaves the number alone.
+        app.OnUi(Sub()
+                     app.Form.RadioButton1.Checked = True
+                     app.Form.TextBox命名.Text = ""
+                     app.Form.TextBox后缀.Text = "7"
+                 End Sub)
+        Assert.EndsWith("\MyIMG\7.jpg", app.Capture())
+    End Sub
+End Class
