@@ -28,6 +28,7 @@ typedef struct {
     frame_cb cb;
     unsigned char *scene, *frame;
     time_t scene_mtime;
+    char scene_path[4096];
 } device;
 
 static device devs[2];
@@ -161,9 +162,13 @@ static void refresh_scene(device *d)
     const char *path = getenv(name);
     struct stat st;
     if (path && *path && stat(path, &st) == 0) {
-        if (st.st_mtime != d->scene_mtime && load_bmp(path, d)) d->scene_mtime = st.st_mtime;
+        if ((st.st_mtime != d->scene_mtime || strcmp(path, d->scene_path)) && load_bmp(path, d)) {
+            d->scene_mtime = st.st_mtime;
+            snprintf(d->scene_path, sizeof d->scene_path, "%s", path);
+        }
         return;
     }
+    d->scene_path[0] = 0;
     if (d->scene_mtime != 1) { draw_scene(d); d->scene_mtime = 1; }
 }
 

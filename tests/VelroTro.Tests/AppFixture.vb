@@ -141,6 +141,23 @@ Public Class AppFixture
              End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Puts a picture of 1280*960 under the main camera (the stand-in's VELROTRO_CAM0_BMP) and waits
+    ''' until it shows; Nothing brings back the stand-in's own page.
+    ''' </summary>
+    Public Sub Scene(name As String, Optional draw As Action(Of Graphics) = Nothing)
+        Dim file As String = Nothing
+        If draw IsNot Nothing Then
+            file = Home & "/" & name & ".bmp"
+            Using bmp As New Bitmap(1280, 960, Imaging.PixelFormat.Format24bppRgb), g As Graphics = Graphics.FromImage(bmp)
+                draw(g)
+                bmp.Save(file, Imaging.ImageFormat.Bmp)
+            End Using
+        End If
+        Environment.SetEnvironmentVariable("VELROTRO_CAM0_BMP", file)
+        NextFrames(3)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         OnUi(Sub() Form.Close())
         ui.Join(20000)

@@ -15,7 +15,7 @@ Public Class DeskewCropTests
                      app.Form.CheckBox自动纠偏.Checked = False
                      app.Form.RadioButton单图.Checked = True
                  End Sub)
-        Environment.SetEnvironmentVariable("VELROTRO_CAM0_BMP", Nothing)
+        app.Scene(Nothing)
         app.DefaultSaveChoices()
     End Sub
 
@@ -48,21 +48,18 @@ Public Class DeskewCropTests
 
     <Fact>
     Public Sub MultiPageDeskewSavesEachPage()
-        Dim scene As String = AppFixture.Home & "/two-pages.bmp"
-        Using bmp As New Bitmap(1280, 960, Imaging.PixelFormat.Format24bppRgb), g As Graphics = Graphics.FromImage(bmp)
-            g.Clear(Color.FromArgb(60, 50, 40))
-            g.FillRectangle(Brushes.White, 80, 150, 450, 600)
-            g.TranslateTransform(900, 480)
-            g.RotateTransform(6)
-            g.FillRectangle(Brushes.White, -200, -300, 400, 600)
-            bmp.Save(scene, Imaging.ImageFormat.Bmp)
-        End Using
-        Environment.SetEnvironmentVariable("VELROTRO_CAM0_BMP", scene)
+        app.Scene("two-pages", Sub(g)
+                                   g.Clear(Color.FromArgb(60, 50, 40))
+                                   g.FillRectangle(Brushes.White, 80, 150, 450, 600)
+                                   g.TranslateTransform(900, 480)
+                                   g.RotateTransform(6)
+                                   g.FillRectangle(Brushes.White, -200, -300, 400, 600)
+                               End Sub)
         app.OnUi(Sub()
                      app.Form.CheckBox自动纠偏.Checked = True
                      app.Form.RadioButton多图.Checked = True
                  End Sub)
-        app.NextFrames(3)
+        app.NextFrames(2)
         Dim before As Integer = app.OnUi(Function() app.Form.ListView1.Items.Count)
         app.Capture()
         AppFixture.WaitFor(Function() app.OnUi(Function() app.Form.ListView1.Items.Count) = before + 2)
