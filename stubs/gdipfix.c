@@ -3,22 +3,30 @@
  * a pixel (as the program's frames are) is read wrongly and breaks every Graphics it is drawn on.
  * GdipCreateBitmapFromScan0 here makes such a bitmap with its own memory and copies the caller's
  * pixels in. Its JPEG encoder also leaves the resolution out of the file, so GdipSaveImageToFile
- * writes the image's resolution into the JFIF header afterwards. Mono opens libgdiplus by its full path, so dlopen is wrapped: a request for libgdiplus
+ * writes the image's resolution into the JFIF header afterwards. Nor can it add pages to a TIFF
+ * (SaveAdd): a TIFF saved here is remembered for its image, and GdipSaveAddImage appends the next
+ * image to it as a page with libtiff. Mono opens libgdiplus by its full path, so dlopen is wrapped: a request for libgdiplus
  * opens this library, whose symbols are searched first and which needs libgdiplus itself, where
  * every other call goes on. */
 #define _GNU_SOURCE
 #include <dlfcn.h>
 #include <stdio.h>
+#include <stdlib.h>
 #include <string.h>
+#include <tiffio.h>
 
 #define PixelFormat24bppRGB 0x00021808
 #define ImageLockModeWrite 2
 
+/* libgdiplus's BitmapData: Width, Height, Stride, PixelFormat, Scan0, then its own fields. */
+typedef union { unsigned char raw[256]; struct { unsigned int w, h; int stride, format; unsigned char *scan0; } f; } locked;
 typedef void *(*dlopen_fn)(const char *, int);
 typedef int (*create_fn)(int, int, int, int, unsigned char *, void **);
 typedef int (*save_fn)(void *, const unsigned short *, const void *, const void *);
 int GdipGetImageHorizontalResolution(void *image, float *resolution);
 int GdipGetImageVerticalResolution(void *image, float *resolution);
+int GdipGetImageWidth(void *image, unsigned int *width);
+int GdipGetImageHeight(void *image, unsigned int *height);
 int GdipBitmapLockBits(void *bitmap, const int *rect, unsigned int flags, int format, void *data);
 int GdipBitmapUnlockBits(void *bitmap, void *data);
 
@@ -30,14 +38,73 @@ int GdipCreateBitmapFromScan0(int width, int height, int stride, int format, uns
         return real(width, height, stride, format, scan0, bitmap);
     int status = real(width, height, 0, format, NULL, bitmap);
     if (status != 0) return status;
-    /* libgdiplus's BitmapData: Width, Height, Stride, PixelFormat, Scan0, then its own fields. */
-    union { unsigned char raw[256]; struct { unsigned int w, h; int stride, format; unsigned char *scan0; } f; } data;
+    locked data;
     int rect[4] = {0, 0, width, height};
     memset(&data, 0, sizeof data);
     status = GdipBitmapLockBits(*bitmap, rect, ImageLockModeWrite, PixelFormat24bppRGB, &data);
     if (status != 0) return status;
     for (int y = 0; y < height; y++) memcpy(data.f.scan0 + (size_t)y * data.f.stride, scan0 + (size_t)y * stride, (size_t)width * 3);
     return GdipBitmapUnlockBits(*bitmap, &data);
+}
+
+/* The TIFF files saved last, by image, for GdipSaveAddImage. */
+static struct { void *image; char path[4096]; } tiffs[8];
+
+static void remember_tiff(void *image, const char *path)
+{
+    unsigned char magic[4];
+    FILE *f = fopen(path, "rb");
+    int tiff = f && fread(magic, 1, 4, f) == 4 && (!memcmp(magic, "II*", 4) || !memcmp(magic, "MM\0*", 4));
+    if (f) fclose(f);
+    for (int i = 0; i < 8; i++)
+        if (tiffs[i].image == image || (!tiffs[i].image && tiff)) {
+            tiffs[i].image = tiff ? image : NULL;
+            if (tiff) snprintf(tiffs[i].path, sizeof tiffs[i].path, "%s", path);
+            return;
+        }
+}
+
+int GdipSaveAddImage(void *image, void *page, const void *params)
+{
+    (void)params;
+    const char *path = NULL;
+    for (int i = 0; i < 8; i++) if (tiffs[i].image == image) path = tiffs[i].path;
+    unsigned int w = 0, h = 0;
+    if (!path || GdipGetImageWidth(page, &w) || GdipGetImageHeight(page, &h)) return 6; /* NotImplemented */
+    int rect[4] = {0, 0, (int)w, (int)h};
+    locked data;
+    memset(&data, 0, sizeof data);
+    if (GdipBitmapLockBits(page, rect, 1 /* ImageLockModeRead */, PixelFormat24bppRGB, &data)) return 1;
+    TIFF *tif = TIFFOpen(path, "a");
+    unsigned char *row = malloc((size_t)w * 3);
+    int status = tif ? 0 : 1;
+    if (tif) {
+        TIFFSetField(tif, TIFFTAG_IMAGEWIDTH, w);
+        TIFFSetField(tif, TIFFTAG_IMAGELENGTH, h);
+        TIFFSetField(tif, TIFFTAG_BITSPERSAMPLE, 8);
+        TIFFSetField(tif, TIFFTAG_SAMPLESPERPIXEL, 3);
+        TIFFSetField(tif, TIFFTAG_PHOTOMETRIC, PHOTOMETRIC_RGB);
+        TIFFSetField(tif, TIFFTAG_PLANARCONFIG, PLANARCONFIG_CONTIG);
+        TIFFSetField(tif, TIFFTAG_COMPRESSION, COMPRESSION_LZW);
+        TIFFSetField(tif, TIFFTAG_SUBFILETYPE, FILETYPE_PAGE);
+        for (unsigned int y = 0; y < h && !status; y++) {
+            unsigned char *bgr = data.f.scan0 + (size_t)y * data.f.stride;
+            for (unsigned int x = 0; x < w; x++) { row[x * 3] = bgr[x * 3 + 2]; row[x * 3 + 1] = bgr[x * 3 + 1]; row[x * 3 + 2] = bgr[x * 3]; }
+            if (TIFFWriteScanline(tif, row, y, 0) < 0) status = 1;
+        }
+        TIFFClose(tif);
+    }
+    free(row);
+    GdipBitmapUnlockBits(page, &data);
+    return status;
+}
+
+/* The closing call (EncoderValueFlush): the pages are written already. */
+int GdipSaveAdd(void *image, const void *params)
+{
+    (void)params;
+    for (int i = 0; i < 8; i++) if (tiffs[i].image == image) { tiffs[i].image = NULL; return 0; }
+    return 6;
 }
 
 int GdipSaveImageToFile(void *image, const unsigned short *file, const void *encoder, const void *params)
@@ -56,6 +123,7 @@ int GdipSaveImageToFile(void *image, const unsigned short *file, const void *enc
         else { path[n++] = (char)(0xF0 | c >> 18); path[n++] = (char)(0x80 | (c >> 12 & 0x3F)); path[n++] = (char)(0x80 | (c >> 6 & 0x3F)); path[n++] = (char)(0x80 | (c & 0x3F)); }
     }
     path[n] = 0;
+    if (status == 0) remember_tiff(image, path);
     unsigned char h[18];
     float x = 0, y = 0;
     FILE *f = status == 0 ? fopen(path, "r+b") : NULL;

@@ -1,5 +1,6 @@
-/* Stand-in for the PDF writer library PdfMaker.dll (pdf_start, pdf_addPage, pdf_end): one PDF at a
- * time, a JPEG per page, written with libharu. The page size follows the JPEG's pixels and the
+/* Stand-in for the PDF writer library PdfMaker.dll (pdf_start, pdf_addPage, pdf_end): a JPEG per
+ * page, written with libharu. A PDF started while another is open (a single capture saved as PDF
+ * during a multi-page PDF) takes the pages until it ends, then the first goes on. The page size follows the JPEG's pixels and the
  * resolution in its JFIF header (96 dpi when it has none). Paths come as GB2312 bytes. */
 #include <hpdf.h>
 #include <stdio.h>
@@ -7,8 +8,9 @@
 #include <string.h>
 #include <iconv.h>
 
-static HPDF_Doc doc;
-static char target[4096];
+static HPDF_Doc docs[4];
+static char targets[4][4096];
+static int depth;
 
 static void from_gb2312(const char *in, char *out, size_t size)
 {
@@ -39,17 +41,20 @@ static void jfif_dpi(const char *path, double *xdpi, double *ydpi)
 
 int pdf_start(const char *path)
 {
-    if (doc) HPDF_Free(doc);
-    doc = HPDF_New(NULL, NULL);
-    from_gb2312(path, target, sizeof target);
-    return doc ? 0 : -1;
+    if (depth == 4) return -1;
+    docs[depth] = HPDF_New(NULL, NULL);
+    if (!docs[depth]) return -1;
+    from_gb2312(path, targets[depth], sizeof targets[depth]);
+    depth++;
+    return 0;
 }
 
 int pdf_addPage(const char *jpeg)
 {
     char path[4096];
     double xdpi, ydpi;
-    if (!doc) return -1;
+    if (!depth) return -1;
+    HPDF_Doc doc = docs[depth - 1];
     from_gb2312(jpeg, path, sizeof path);
     HPDF_Image image = HPDF_LoadJpegImageFromFile(doc, path);
     if (!image) { HPDF_ResetError(doc); return -1; }
@@ -64,9 +69,9 @@ int pdf_addPage(const char *jpeg)
 
 int pdf_end(void)
 {
-    if (!doc) return -1;
-    int status = HPDF_SaveToFile(doc, target);
-    HPDF_Free(doc);
-    doc = NULL;
+    if (!depth) return -1;
+    depth--;
+    int status = HPDF_SaveToFile(docs[depth], targets[depth]);
+    HPDF_Free(docs[depth]);
     return status == HPDF_OK ? 0 : -1;
 }

@@ -1,0 +1,81 @@
+Imports PdfSharp.Pdf.IO
+
+<Collection("app")>
+Public Class PdfTests
+    Implements IDisposable
+    Private ReadOnly app As AppFixture
+
+    Public Sub New(app As AppFixture)
+        Me.app = app
+        app.OpenBehindCheck(1280, 960)
+        app.DefaultSaveChoices()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        app.OnUi(Sub()
+                     app.Form.CheckBox多页PDF.Checked = False
+                     app.Form.CheckBoxPDF加密.Checked = False
+                     app.Form.CheckBox保留素材.Checked = False
+                 End Sub)
+        app.DefaultSaveChoices()
+    End Sub
+
+    Private Shared Function Pages(path As String) As Integer
+        Using pdf = PdfReader.Open(path, PdfDocumentOpenMode.Import)
+            Return pdf.PageCount
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub ThreeCapturesInMultiPageModeGiveOneThreePagePdf()
+        app.OnUi(Sub()
+                     app.Form.CheckBox保留素材.Checked = True
+                     app.Form.CheckBox多页PDF.Checked = True
+                 End Sub)
+        Dim first As String = app.Capture()
+        app.Capture()
+        app.Capture()
+        Assert.Equal("页数: 3", app.OnUi(Function() app.Form.Label12.Text))
+        app.OnUi(Sub() app.Form.CheckBox多页PDF.Checked = False)
+        Dim pdf As String = first.Substring(0, first.Length - 4) & ".pdf"
+        Assert.Equal(pdf, app.Field("multiPDFpath"))
+        Assert.Equal(3, Pages(pdf))
+    End Sub
+
+    <Fact>
+    Public Sub EncryptedPdfOpensOnlyWithThePassword()
+        app.Answers.Enqueue("s3cret")
+        app.OnUi(Sub()
+                     app.Form.ComboBox文件类型.SelectedIndex = 3
+                     app.Form.CheckBoxPDF加密.Checked = True
+                 End Sub)
+        Dim path As String = app.Capture()
+        Assert.ThrowsAny(Of Exception)(Sub() PdfReader.Open(path, PdfDocumentOpenMode.Import).Dispose())
+        Using pdf = PdfReader.Open(path, "s3cret", PdfDocumentOpenMode.Import)
+            Assert.Equal(1, pdf.PageCount)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectedFilesMergeIntoOnePdfAndOneTif()
+        app.OnUi(Sub() app.Form.CheckBox保留素材.Checked = True)
+        app.Capture()
+        app.OnUi(Sub() app.Form.ComboBox文件类型.SelectedIndex = 4)
+        app.Capture()
+        app.OnUi(Sub()
+                     For Each item As ListViewItem In app.Form.ListView1.Items
+                         item.Selected = item.Index >= app.Form.ListView1.Items.Count - 2
+                     Next
+                 End Sub)
+        Dim merged = Function(button As Button)
+                         Dim count As Integer = app.Messages.Count
+                         app.OnUi(Sub() button.PerformClick())
+                         AppFixture.WaitFor(Function() app.Messages.Count > count)
+                         Return app.Messages.Last().Replace("合并完成！文件位置：", "")
+                     End Function
+        Assert.Equal(2, Pages(merged(app.OnUi(Function() app.Form.ButtonPDF))))
+        Using tif As Image = Image.FromFile(merged(app.OnUi(Function() app.Form.ButtonTIF)))
+            Assert.Equal(2, tif.GetFrameCount(Imaging.FrameDimension.Page))
+        End Using
+    End Sub
+End Class
