@@ -89,4 +89,34 @@ Public Class MarkAndCodeTests
         Assert.EndsWith("\MyIMG\INV-2041_1.png", app.Capture())
         Assert.EndsWith("\MyIMG\INV-2041_2.png", app.Capture())
     End Sub
+
+    <Fact>
+    Public Sub PagePhotographedUpsideDownIsSavedUprightWithIsCheckDir1()
+        Dim text As String = "The quick brown fox jumps over the lazy dog while the scanner reads every line of this page"
+        app.Scene("upside-down", Sub(g)
+                                     g.Clear(Color.White)
+                                     g.TranslateTransform(1280, 960)
+                                     g.RotateTransform(180)
+                                     g.FillRectangle(Brushes.Black, 20, 20, 60, 60)
+                                     Using font As New Font("DejaVu Sans", 22)
+                                         For line As Integer = 0 To 17
+                                             g.DrawString(text.Substring(line Mod 20, 60), font, Brushes.Black, 100, 100 + line * 44)
+                                         Next
+                                     End Using
+                                 End Sub)
+        Dim ini As String = AppFixture.Home & "\RalretraOFFICESET.ini"
+        File.WriteAllText(ini, app.StartIni.Replace("isCheckDir=0", "isCheckDir=1"))
+        Try
+            app.OnUi(Sub() app.Form.getConfigParameter())
+            app.OnUi(Sub() app.Form.ComboBox文件类型.SelectedIndex = 4)
+            Dim path As String = app.Capture()
+            Using img As New Bitmap(path)
+                Assert.True(img.GetPixel(50, 50).GetBrightness() < 0.2, "the corner mark back at the top left")
+                Assert.True(img.GetPixel(1230, 910).GetBrightness() > 0.8)
+            End Using
+        Finally
+            File.WriteAllText(ini, app.StartIni)
+            app.OnUi(Sub() app.Form.getConfigParameter())
+        End Try
+    End Sub
 End Class
