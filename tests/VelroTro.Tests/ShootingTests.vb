@@ -1,0 +1,69 @@
+<Collection("app")>
+Public Class ShootingTests
+    Implements IDisposable
+    Private ReadOnly app As AppFixture
+
+    Public Sub New(app As AppFixture)
+        Me.app = app
+        app.OpenBehindCheck(1280, 960)
+        app.DefaultSaveChoices()
+        app.OnUi(Sub() app.Form.ComboBox文件类型.SelectedIndex = 4)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        app.Scene(Nothing)
+        app.DefaultSaveChoices()
+    End Sub
+
+    Private Function Listed() As Integer
+        Return app.OnUi(Function() app.Form.ListView1.Items.Count)
+    End Function
+
+    <Fact>
+    Public Sub TimedRunOfThreeShotsWritesThreeFiles()
+        Dim before As Integer = Listed()
+        app.OnUi(Sub() app.Form.Button定时连拍.PerformClick())
+        Dim timing = app.OnUi(Function() Global.VelroTro.My.MyProject.Forms.TimingShot)
+        app.OnUi(Sub()
+                     timing.NumericUpDown张数.Value = 3
+                     timing.NumericUpDown间隔.Value = 1
+                     timing.Button开始.PerformClick()
+                 End Sub)
+        AppFixture.WaitFor(Function() Listed() = before + 3)
+        Threading.Thread.Sleep(1500)
+        Assert.Equal(before + 3, Listed())
+        Assert.Equal("3", app.OnUi(Function() timing.Label4.Text))
+        Assert.False(app.OnUi(Function() app.Form.Timer连拍.Enabled))
+        app.OnUi(Sub() timing.Close())
+    End Sub
+
+    <Fact>
+    Public Sub SmartRunShootsOncePerPagePlaced()
+        Dim page = Function(shade As Integer) Sub(g As Graphics)
+                                                  g.Clear(Color.FromArgb(40, 40, 40))
+                                                  g.FillRectangle(New SolidBrush(Color.FromArgb(shade, shade, shade)), 300, 200, 680, 560)
+                                              End Sub
+        app.Scene("page-a", page(250))
+        Dim before As Integer = Listed()
+        app.OnUi(Sub() app.Form.Button连拍.PerformClick())
+        Dim wise = app.OnUi(Function() Global.VelroTro.My.MyProject.Forms.WiseShoot)
+        Assert.False(app.OnUi(Function() app.Form.Button主头拍照.Enabled))
+        app.OnUi(Sub() wise.Button开始.PerformClick())
+        AppFixture.WaitFor(Function() Listed() = before + 1)
+        Threading.Thread.Sleep(4000)
+        Assert.Equal(before + 1, Listed())
+        Assert.Equal("拍照完成，请换纸", app.OnUi(Function() wise.Label3.Text))
+        ' Another page goes under the camera.
+        app.Scene("page-b", page(170))
+        AppFixture.WaitFor(Function() Listed() = before + 2)
+        Threading.Thread.Sleep(4000)
+        Assert.Equal(before + 2, Listed())
+        Assert.Equal("2", app.OnUi(Function() wise.Label2.Text))
+        app.OnUi(Sub()
+                     wise.Button停止.PerformClick()
+                     wise.Close()
+                 End Sub)
+        Assert.True(app.OnUi(Function() app.Form.Button主头拍照.Enabled))
+        Assert.False(CBool(app.Field("isWiseShoot")))
+    End Sub
+End Class
