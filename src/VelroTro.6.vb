@@ -32,7 +32,7 @@ Partial Public Class VelroTro
             If isWiseShoot = False Then
                 ' The joint flag must be set before isGetBmp, so the capture already sees that
                 ' both cameras are wanted.
-                If JoinInMainCam = 1 And isOpenSecCam Then isJoinTakePhoto = True
+                If JoinInMainCam <> 0 And isOpenSecCam Then isJoinTakePhoto = True
                 ' This only requests a capture. The frame is taken wherever isGetBmp is read.
                 isGetBmp = True
 

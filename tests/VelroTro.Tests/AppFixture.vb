@@ -12,6 +12,8 @@ Public Class AppFixture
     Public Shared ReadOnly Home As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
     Public ReadOnly Messages As New List(Of String)
     Public ReadOnly Answers As New Queue(Of String)
+    ' Exceptions that reached the main window's message loop.
+    Public ReadOnly Errors As New List(Of String)
     Public Form As Global.VelroTro.VelroTro
     ' What the start showed: the messages and the main camera list, and whether a camera opened.
     Public ReadOnly StartIni As String
@@ -28,6 +30,8 @@ Public Class AppFixture
         Directory.CreateDirectory(Home)
         Dim shown As New ManualResetEvent(False)
         ui = New Thread(Sub()
+                            Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
+                            AddHandler Application.ThreadException, Sub(sender, e) Errors.Add(e.Exception.ToString())
                             Form = Global.VelroTro.My.MyProject.Forms.VelroTro
                             AddHandler Form.Shown, Sub() shown.Set()
                             Dim answerer As New System.Windows.Forms.Timer With {.Interval = 50, .Enabled = True}
@@ -119,6 +123,22 @@ Public Class AppFixture
             Dim seen As Object = Field("bm")
             WaitFor(Function() Field("bm") IsNot seen)
         Next
+        Assert.Empty(Errors)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the secondary camera (device 1 at 640*480, as CheckAndOpenSecCam chooses) the way the
+    ''' program does: 打开视频, whose device check refuses, then what follows a passed check.
+    ''' </summary>
+    Public Sub OpenSecondBehindCheck()
+        If CBool(Field("isOpenSecCam")) Then Exit Sub
+        OnUi(Sub() Form.CheckBox打开副摄像头.Checked = True)
+        Dim cam As Object = Field("mySecCam")
+        Assert.Equal(0, [Call]("OpenCamera2", cam.id, cam.videoMode, cam.width, cam.height))
+        SetField("isOpenSecCam", True)
+        SetField("iscomboboxchang2", True)
+        [Call]("副头尺寸大小初始化")
+        WaitFor(Function() Field("bufo2") <> IntPtr.Zero)
     End Sub
 
     ''' <summary>

@@ -42,7 +42,7 @@ Public Class PreviewTests
         Dim box As Rectangle = PictureBox(bmp)
         Assert.True(box.Width > bmp.Width * 0.9, "the picture fills the panel's width")
         Assert.True(bmp.GetPixel(box.X + box.Width \ 2, box.Y + box.Height \ 2).GetBrightness() > 0.5, "the page lies in the middle")
-        Assert.True(bmp.GetPixel(box.X + 3, box.Y + 3).GetBrightness() < 0.5, "the desk around it")
+        Assert.True(bmp.GetPixel(box.Right - 4, box.Bottom - 4).GetBrightness() < 0.5, "the desk around it")
     End Sub
 
     <Fact>
