@@ -1,4 +1,5 @@
 Imports System.Drawing.Imaging
+Imports System.Runtime.InteropServices
 
 Partial Public Class VelroTro
     Inherits System.Windows.Forms.Form
@@ -129,7 +130,8 @@ Partial Public Class VelroTro
 #Region "系统"
     Public Declare Function GetPrivateProfileString Lib "kernel32.dll" Alias "GetPrivateProfileStringA" (ByVal section As String, ByVal key As String, ByVal def As String, ByVal value As String, ByVal size As Integer, ByVal file As String) As Integer
     Public Declare Function WritePrivateProfileString Lib "kernel32.dll" Alias "WritePrivateProfileStringA" (ByVal section As String, ByVal key As String, ByVal value As String, ByVal file As String) As Integer
-    Public Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As IntPtr, ByVal verb As String, ByVal file As String, ByVal params As String, ByVal dir As String, ByVal show As Integer) As IntPtr
+    ' The strings only go in, so they are passed as plain strings; vbNullString becomes NULL.
+    Public Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As IntPtr, <MarshalAs(UnmanagedType.LPStr)> ByVal verb As String, <MarshalAs(UnmanagedType.LPStr)> ByVal file As String, <MarshalAs(UnmanagedType.LPStr)> ByVal params As String, <MarshalAs(UnmanagedType.LPStr)> ByVal dir As String, ByVal show As Integer) As IntPtr
 #End Region
 
 End Class

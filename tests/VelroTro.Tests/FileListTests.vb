@@ -1,0 +1,75 @@
+<Collection("app")>
+Public Class FileListTests
+    Implements IDisposable
+    Private ReadOnly app As AppFixture
+
+    Public Sub New(app As AppFixture)
+        Me.app = app
+        app.OpenBehindCheck(1280, 960)
+        app.DefaultSaveChoices()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        app.DefaultSaveChoices()
+    End Sub
+
+    ''' <summary>Saves a capture and selects it alone in the list.</summary>
+    Private Function SelectNewCapture() As String
+        Dim path As String = app.Capture()
+        app.OnUi(Sub()
+                     For Each item As ListViewItem In app.Form.ListView1.Items
+                         item.Selected = item.Name = path
+                     Next
+                 End Sub)
+        Return path
+    End Function
+
+    <Fact>
+    Public Sub DeleteRemovesTheFileAndItsItem()
+        Dim path As String = SelectNewCapture()
+        Dim count As Integer = app.OnUi(Function() app.Form.ListView1.Items.Count)
+        app.OnUi(Sub() app.Form.删除ToolStripMenuItem.PerformClick())
+        Assert.False(File.Exists(path))
+        Assert.Equal(count - 1, app.OnUi(Function() app.Form.ListView1.Items.Count))
+        Assert.Equal(count - 1, app.OnUi(Function() app.Form.ImageList1.Images.Count))
+    End Sub
+
+    <Fact>
+    Public Sub OpenHandsTheFileToTheDesktopOpener()
+        ' A stand-in for the desktop's opener that notes what it was given.
+        Dim bin As String = AppFixture.Home & "/bin"
+        Directory.CreateDirectory(bin)
+        File.WriteAllText(bin & "/xdg-open", "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > """ & bin & "/opened""" & vbLf)
+        Process.Start("chmod", "+x " & bin & "/xdg-open").WaitForExit()
+        Dim path As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & path)
+        Try
+            Dim saved As String = SelectNewCapture()
+            app.OnUi(Sub() app.Form.打开ToolStripMenuItem.PerformClick())
+            AppFixture.WaitFor(Function() File.Exists(bin & "/opened") AndAlso File.ReadAllText(bin & "/opened") <> "")
+            Assert.Equal(saved, File.ReadAllText(bin & "/opened"))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CopyPutsTheFileOnTheClipboard()
+        Dim path As String = SelectNewCapture()
+        app.OnUi(Sub() app.Form.复制ToolStripMenuItem.PerformClick())
+        Dim names As String() = app.OnUi(Function() CType(Clipboard.GetDataObject().GetData("FileNameW"), String()))
+        Assert.Equal({path}, names)
+    End Sub
+
+    <Fact>
+    Public Sub RenameRenamesTheFileOnDisk()
+        Dim path As String = SelectNewCapture()
+        app.OnUi(Sub() app.Form.重命名ToolStripMenuItem.PerformClick())
+        Dim index As Integer = app.OnUi(Function() app.Form.ListView1.SelectedItems(0).Index)
+        app.Call("ListView1_AfterLabelEdit", app.Form.ListView1, New LabelEditEventArgs(index, "renamed-page.jpg"))
+        Dim renamed As String = AppFixture.Home & "\MyIMG\renamed-page.jpg"
+        Assert.False(File.Exists(path))
+        Assert.True(File.Exists(renamed))
+        Assert.Equal(renamed, app.OnUi(Function() app.Form.ListView1.Items(index).Name))
+    End Sub
+End Class
