@@ -5,7 +5,9 @@
  * pixels in. Its JPEG encoder also leaves the resolution out of the file, so GdipSaveImageToFile
  * writes the image's resolution into the JFIF header afterwards. Nor can it add pages to a TIFF
  * (SaveAdd): a TIFF saved here is remembered for its image, and GdipSaveAddImage appends the next
- * image to it as a page with libtiff. Mono opens libgdiplus by its full path, so dlopen is wrapped: a request for libgdiplus
+ * image to it as a page with libtiff. And on a printer's (PostScript) graphics it draws images in
+ * points where the page's units are hundredths of an inch, so an image there is drawn 100/72 too
+ * large: GdipDrawImageRectRect(I) scales the destination back on those graphics. Mono opens libgdiplus by its full path, so dlopen is wrapped: a request for libgdiplus
  * opens this library, whose symbols are searched first and which needs libgdiplus itself, where
  * every other call goes on. */
 #define _GNU_SOURCE
@@ -136,6 +138,43 @@ int GdipSaveImageToFile(void *image, const unsigned short *file, const void *enc
     }
     fclose(f);
     return status;
+}
+
+/* The printer graphics made so far (PostScript, from GdipGetPostScriptGraphicsContext). */
+static void *printer_graphics[16];
+
+typedef int (*ps_fn)(char *, int, int, double, double, void **);
+int GdipGetPostScriptGraphicsContext(char *file, int width, int height, double dpix, double dpiy, void **graphics)
+{
+    static ps_fn real;
+    if (!real) real = (ps_fn)dlsym(RTLD_NEXT, "GdipGetPostScriptGraphicsContext");
+    int status = real(file, width, height, dpix, dpiy, graphics);
+    static int next;
+    if (status == 0) printer_graphics[next++ % 16] = *graphics;
+    return status;
+}
+
+static float printer_scale(void *graphics)
+{
+    for (int i = 0; i < 16; i++) if (printer_graphics[i] == graphics) return 72.0f / 100.0f;
+    return 1.0f;
+}
+
+typedef int (*rectf_fn)(void *, void *, float, float, float, float, float, float, float, float, int, void *, void *, void *);
+int GdipDrawImageRectRect(void *g, void *img, float x, float y, float w, float h, float sx, float sy, float sw, float sh, int unit, void *attr, void *cb, void *data)
+{
+    static rectf_fn real;
+    if (!real) real = (rectf_fn)dlsym(RTLD_NEXT, "GdipDrawImageRectRect");
+    float k = printer_scale(g);
+    return real(g, img, x * k, y * k, w * k, h * k, sx, sy, sw, sh, unit, attr, cb, data);
+}
+
+int GdipDrawImageRectRectI(void *g, void *img, int x, int y, int w, int h, int sx, int sy, int sw, int sh, int unit, void *attr, void *cb, void *data)
+{
+    static rectf_fn real;
+    if (!real) real = (rectf_fn)dlsym(RTLD_NEXT, "GdipDrawImageRectRect");
+    float k = printer_scale(g);
+    return real(g, img, x * k, y * k, w * k, h * k, sx, sy, sw, sh, unit, attr, cb, data);
 }
 
 void *dlopen(const char *name, int flags)

@@ -22,7 +22,11 @@ Public Class AppFixture
     Public ReadOnly StartOpened As Boolean
     Private ReadOnly ui As Thread
 
+    ' The one started, for what it reports when a wait runs out.
+    Private Shared Current As AppFixture
+
     Public Sub New()
+        Current = Me
         If Not Home.Contains("velrotro-tests") Then Throw New InvalidOperationException("run with the test project's test.runsettings (HOME " & Home & ")")
         For Each entry In Directory.GetFileSystemEntries(Path.GetDirectoryName(Home), Path.GetFileName(Home) & "*")
             If Directory.Exists(entry) Then Directory.Delete(entry, True) Else File.Delete(entry)
@@ -58,6 +62,9 @@ Public Class AppFixture
                     Messages.Add(CStr(open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(open)))
                 End SyncLock
                 open.Close()
+            ElseIf open.GetType().Name = "DialogForm" AndAlso open.Visible AndAlso open.AcceptButton IsNot Nothing Then
+                ' The print dialog: OK.
+                open.AcceptButton.PerformClick()
             ElseIf (TypeOf open Is Global.VelroTro.InputFileName OrElse TypeOf open Is Global.VelroTro.InputPassword) AndAlso open.Visible Then
                 open.Controls("TextBox1").Text = If(Answers.Count > 0, Answers.Dequeue(), "")
                 open.DialogResult = DialogResult.OK
@@ -89,7 +96,7 @@ Public Class AppFixture
     Public Shared Sub WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 30)
         Dim until As Date = Now.AddSeconds(seconds)
         While Not condition()
-            If Now > until Then Throw New TimeoutException()
+            If Now > until Then Throw New TimeoutException(String.Join(vbLf, Current.Errors.Concat(Current.OnUi(Function() Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().FullName & " " & f.Visible).ToList()))))
             Thread.Sleep(50)
         End While
     End Sub

@@ -1,0 +1,65 @@
+''' <summary>
+''' Printing goes to the printer stand-in of .ci/setup: CUPS with a PDF printer, whose printouts are
+''' PDF files in ~/PDF of the user (by the user database, not the test's home folder).
+''' </summary>
+<Collection("app")>
+Public Class PrintTests
+    Implements IDisposable
+    Private ReadOnly app As AppFixture
+    Private ReadOnly printouts As String
+
+    Public Sub New(app As AppFixture)
+        Me.app = app
+        app.OpenBehindCheck(1280, 960)
+        app.DefaultSaveChoices()
+        Dim getent As Process = Process.Start(New ProcessStartInfo("sh", "-c ""getent passwd $(id -un) | cut -d: -f6""") With {.RedirectStandardOutput = True, .UseShellExecute = False})
+        printouts = getent.StandardOutput.ReadToEnd().Trim() & "/PDF"
+        Directory.CreateDirectory(printouts)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        app.OnUi(Sub()
+                     app.Form.RadioButton1比1.Checked = True
+                     app.Form.TabControl1.SelectedTab = app.Form.TabPage1
+                 End Sub)
+        app.DefaultSaveChoices()
+    End Sub
+
+    ''' <summary>Runs the job and returns the share of the printed page's width and height that the picture covers.</summary>
+    Private Function Printed(job As Action) As SizeF
+        Dim before As String() = Directory.GetFiles(printouts)
+        job()
+        Dim pdf As String = Nothing
+        AppFixture.WaitFor(Function()
+                               pdf = Directory.GetFiles(printouts).Except(before).FirstOrDefault()
+                               Return pdf IsNot Nothing AndAlso New FileInfo(pdf).Length > 0
+                           End Function, 60)
+        Threading.Thread.Sleep(500)
+        Dim png As String = AppFixture.Home & "/printout"
+        Process.Start("pdftoppm", "-r 30 -png -singlefile """ & pdf & """ " & png).WaitForExit()
+        Using page As New Bitmap(png & ".png")
+            Dim left = page.Width, top = page.Height, right = 0, bottom = 0
+            For y = 0 To page.Height - 1
+                For x = 0 To page.Width - 1
+                    If page.GetPixel(x, y).GetBrightness() < 0.9 Then
+                        left = Math.Min(left, x) : right = Math.Max(right, x) : top = Math.Min(top, y) : bottom = Math.Max(bottom, y)
+                    End If
+                Next
+            Next
+            Return New SizeF((right - left + 1) / page.Width, (bottom - top + 1) / page.Height)
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub CopyPrintsTheCaptureAtActualSizeOrStretched()
+        app.OnUi(Sub() app.Form.TabControl1.SelectedTab = app.Form.TabPage2)
+        ' 1:1 turns the 1280*960 picture of 215 dpi upright on A4: 4.47 by 5.95 inches of 8.27 by 11.69.
+        Dim actual As SizeF = Printed(Sub() app.OnUi(Sub() app.Form.Button打印.PerformClick()))
+        Assert.InRange(actual.Width, 0.5, 0.58)
+        Assert.InRange(actual.Height, 0.47, 0.55)
+        app.OnUi(Sub() app.Form.RadioButton缩放.Checked = True)
+        Assert.Equal(2, app.Field("Config").PrintType)
+        Dim stretched As SizeF = Printed(Sub() app.OnUi(Sub() app.Form.Button打印.PerformClick()))
+        Assert.True(stretched.Width > 0.9 AndAlso stretched.Height > 0.9, stretched.ToString())
+    End Sub
+End Class
