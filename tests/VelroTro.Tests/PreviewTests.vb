@@ -79,4 +79,68 @@ Public Class PreviewTests
         Assert.Equal(0, app.Field("翻转角度"))
         Assert.Equal(wide, PictureBox(Preview()))
     End Sub
+
+    <Fact>
+    Public Sub WheelZoomsLikeTheButtons()
+        app.OnUi(Sub() app.Form.ToolStripButton适合大小.PerformClick())
+        Dim fit As Integer = app.Field("放大倍数")
+        app.Call("Scan_MouseWheel", app.Form, New MouseEventArgs(MouseButtons.None, 0, 0, 0, 120))
+        Assert.Equal(fit + 2, app.Field("放大倍数"))
+        app.Call("Scan_MouseWheel", app.Form, New MouseEventArgs(MouseButtons.None, 0, 0, 0, -120))
+        Assert.Equal(fit + 1, app.Field("放大倍数"))
+    End Sub
+
+    ''' <summary>Mean brightness of the middle of the panel's picture.</summary>
+    Private Function MiddleBrightness() As Double
+        Dim bmp As Bitmap = Preview()
+        Dim sum As Double = 0, n As Integer = 0
+        For y = bmp.Height \ 3 To bmp.Height * 2 \ 3 - 1 Step 3
+            For x = bmp.Width \ 3 To bmp.Width * 2 \ 3 - 1 Step 3
+                sum += bmp.GetPixel(x, y).GetBrightness()
+                n += 1
+            Next
+        Next
+        Return sum / n
+    End Function
+
+    <Fact>
+    Public Sub BrightnessAndExposureChangeThePictureAndDefaultBringsThemBack()
+        app.OnUi(Sub() app.Form.ToolStripButton适合大小.PerformClick())
+        Dim normal As Double = MiddleBrightness()
+        app.OnUi(Sub() app.Form.TrackBar亮度.Value = app.Form.TrackBar亮度.Minimum)
+        app.Call("TrackBar亮度_Scroll", app.Form.TrackBar亮度, EventArgs.Empty)
+        Dim darker As Double = MiddleBrightness()
+        Assert.True(darker < normal - 0.1, darker & " < " & normal)
+        app.OnUi(Sub() app.Form.CheckBox自动曝光.Checked = False)
+        app.OnUi(Sub() app.Form.TrackBar曝光.Value = app.Form.TrackBar曝光.Maximum)
+        app.Call("TrackBar曝光_Scroll", app.Form.TrackBar曝光, EventArgs.Empty)
+        Assert.True(MiddleBrightness() > darker + 0.1, "more exposure")
+        app.OnUi(Sub()
+                     app.Form.TabControl1.SelectedTab = app.Form.TabPage2
+                     app.Form.Button默认.PerformClick()
+                     app.Form.TabControl1.SelectedTab = app.Form.TabPage1
+                 End Sub)
+        Assert.Equal(0, app.OnUi(Function() app.Form.TrackBar亮度.Value))
+        Assert.Equal(-6, app.OnUi(Function() app.Form.TrackBar曝光.Value))
+        Assert.Equal(normal, MiddleBrightness(), 1)
+        app.OnUi(Sub() app.Form.CheckBox自动曝光.Checked = True)
+    End Sub
+
+    <Fact>
+    Public Sub FullScreenShowsThePictureAloneAndItsBarHidesWhenTheMouseRests()
+        Dim windowed As Rectangle = app.OnUi(Function() app.Form.Panel11.Bounds)
+        app.OnUi(Sub() app.Form.ToolStripButton全屏.PerformClick())
+        Try
+            Assert.Equal(Screen.PrimaryScreen.Bounds.Size, app.OnUi(Function() app.Form.Panel11.Size))
+            Assert.False(app.OnUi(Function() app.Form.TabControl1.Visible))
+            AppFixture.WaitFor(Function() Not app.OnUi(Function() app.Form.Panel8.Visible))
+            Dim box As Rectangle = PictureBox(Preview())
+            Assert.True(box.Height > Screen.PrimaryScreen.Bounds.Height * 0.9, "the picture fills the screen's height")
+        Finally
+            app.OnUi(Sub() app.Form.ToolStripButton退出全屏.PerformClick())
+        End Try
+        Assert.Equal(windowed.Location, app.OnUi(Function() app.Form.Panel11.Location))
+        Assert.Equal(windowed.Height, app.OnUi(Function() app.Form.Panel11.Height))
+        Assert.True(app.OnUi(Function() app.Form.TabControl1.Visible))
+    End Sub
 End Class
