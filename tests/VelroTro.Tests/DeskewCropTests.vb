@@ -92,4 +92,29 @@ Public Class DeskewCropTests
             app.OnUi(Sub() app.Form.ToolStripButton裁剪.PerformClick())
         End Try
     End Sub
+
+    <Fact>
+    Public Sub GreyRemovalWhitensAGreyishPageOnTheDeskewPath()
+        app.Scene("grey-page", Sub(g)
+                                   g.Clear(Color.FromArgb(40, 40, 40))
+                                   g.FillRectangle(New SolidBrush(Color.FromArgb(200, 200, 200)), 300, 200, 680, 560)
+                                   For line As Integer = 0 To 9
+                                       g.FillRectangle(Brushes.Black, 360, 260 + line * 50, 560, 12)
+                                   Next
+                               End Sub)
+        app.OnUi(Sub()
+                     app.Form.CheckBox自动纠偏.Checked = True
+                     app.Form.CheckBox去灰.Checked = True
+                 End Sub)
+        Try
+            Dim path As String = app.Capture()
+            Using img As New Bitmap(path)
+                Assert.InRange(img.Width, 670, 690)
+                Assert.True(img.GetPixel(20, 20).GetBrightness() > 0.98, "paper")
+                Assert.True(img.GetPixel(img.Width \ 2, 66).GetBrightness() < 0.3, "text")
+            End Using
+        Finally
+            app.OnUi(Sub() app.Form.CheckBox去灰.Checked = False)
+        End Try
+    End Sub
 End Class
