@@ -2,17 +2,10 @@ Imports System.Drawing.Imaging
 
 <Collection("app")>
 Public Class CaptureTests
-    Implements IDisposable
-    Private ReadOnly app As AppFixture
+    Inherits CameraTest
 
     Public Sub New(app As AppFixture)
-        Me.app = app
-        app.OpenBehindCheck(1280, 960)
-        app.DefaultSaveChoices()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        app.DefaultSaveChoices()
+        MyBase.New(app, 1)
     End Sub
 
     ''' <summary>The camera's picture: the page in the middle, the desk in the corner.</summary>

@@ -1,22 +1,16 @@
 <Collection("app")>
 Public Class DeskewCropTests
-    Implements IDisposable
-    Private ReadOnly app As AppFixture
+    Inherits CameraTest
 
     Public Sub New(app As AppFixture)
-        Me.app = app
-        app.OpenBehindCheck(1280, 960)
-        app.DefaultSaveChoices()
-        app.OnUi(Sub() app.Form.ComboBox文件类型.SelectedIndex = 4)
+        MyBase.New(app, 4)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Protected Overrides Sub Reset()
         app.OnUi(Sub()
                      app.Form.CheckBox自动纠偏.Checked = False
                      app.Form.RadioButton单图.Checked = True
                  End Sub)
-        app.Scene(Nothing)
-        app.DefaultSaveChoices()
     End Sub
 
     Private Shared Function Brightness(path As String, area As Rectangle) As Double

@@ -1,16 +1,9 @@
 <Collection("app")>
 Public Class FileListTests
-    Implements IDisposable
-    Private ReadOnly app As AppFixture
+    Inherits CameraTest
 
     Public Sub New(app As AppFixture)
-        Me.app = app
-        app.OpenBehindCheck(1280, 960)
-        app.DefaultSaveChoices()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        app.DefaultSaveChoices()
+        MyBase.New(app, 1)
     End Sub
 
     ''' <summary>Saves a capture and selects it alone in the list.</summary>

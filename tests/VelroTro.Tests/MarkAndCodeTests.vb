@@ -1,22 +1,16 @@
 <Collection("app")>
 Public Class MarkAndCodeTests
-    Implements IDisposable
-    Private ReadOnly app As AppFixture
+    Inherits CameraTest
 
     Public Sub New(app As AppFixture)
-        Me.app = app
-        app.OpenBehindCheck(1280, 960)
-        app.DefaultSaveChoices()
-        app.OnUi(Sub() app.Form.ComboBox文件类型.SelectedIndex = 4)
+        MyBase.New(app, 4)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Protected Overrides Sub Reset()
         app.OnUi(Sub()
                      app.Form.CheckBox打水印.Checked = False
                      app.Form.CheckBoxQR.Checked = False
                  End Sub)
-        app.Scene(Nothing)
-        app.DefaultSaveChoices()
     End Sub
 
     ''' <summary>How many pixels of the area are clearly of the colour.</summary>

@@ -1,23 +1,17 @@
 <Collection("app")>
 Public Class MergeTests
-    Implements IDisposable
-    Private ReadOnly app As AppFixture
+    Inherits CameraTest
     Private Shared ReadOnly Shots() As Color = {Color.Red, Color.Blue, Color.Green, Color.Yellow}
 
     Public Sub New(app As AppFixture)
-        Me.app = app
-        app.OpenBehindCheck(1280, 960)
-        app.DefaultSaveChoices()
-        app.OnUi(Sub() app.Form.ComboBox文件类型.SelectedIndex = 4)
+        MyBase.New(app, 4)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Protected Overrides Sub Reset()
         app.OnUi(Sub()
                      app.Form.CheckBox图像合并.Checked = False
                      app.Form.CheckBox身份证.Checked = False
                  End Sub)
-        app.Scene(Nothing)
-        app.DefaultSaveChoices()
     End Sub
 
     ''' <summary>Takes count shots of one colour each; returns the merged file.</summary>

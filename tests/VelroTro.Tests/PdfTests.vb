@@ -2,22 +2,18 @@ Imports PdfSharp.Pdf.IO
 
 <Collection("app")>
 Public Class PdfTests
-    Implements IDisposable
-    Private ReadOnly app As AppFixture
+    Inherits CameraTest
 
     Public Sub New(app As AppFixture)
-        Me.app = app
-        app.OpenBehindCheck(1280, 960)
-        app.DefaultSaveChoices()
+        MyBase.New(app, 1)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Protected Overrides Sub Reset()
         app.OnUi(Sub()
                      app.Form.CheckBox多页PDF.Checked = False
                      app.Form.CheckBoxPDF加密.Checked = False
                      app.Form.CheckBox保留素材.Checked = False
                  End Sub)
-        app.DefaultSaveChoices()
     End Sub
 
     Private Shared Function Pages(path As String) As Integer

@@ -4,25 +4,21 @@
 ''' </summary>
 <Collection("app")>
 Public Class PrintTests
-    Implements IDisposable
-    Private ReadOnly app As AppFixture
+    Inherits CameraTest
     Private ReadOnly printouts As String
 
     Public Sub New(app As AppFixture)
-        Me.app = app
-        app.OpenBehindCheck(1280, 960)
-        app.DefaultSaveChoices()
+        MyBase.New(app, 1)
         Dim getent As Process = Process.Start(New ProcessStartInfo("sh", "-c ""getent passwd $(id -un) | cut -d: -f6""") With {.RedirectStandardOutput = True, .UseShellExecute = False})
         printouts = getent.StandardOutput.ReadToEnd().Trim() & "/PDF"
         Directory.CreateDirectory(printouts)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Protected Overrides Sub Reset()
         app.OnUi(Sub()
                      app.Form.RadioButton1比1.Checked = True
                      app.Form.TabControl1.SelectedTab = app.Form.TabPage1
                  End Sub)
-        app.DefaultSaveChoices()
     End Sub
 
     ''' <summary>Runs the job and returns the share of the printed page's width and height that the picture covers.</summary>

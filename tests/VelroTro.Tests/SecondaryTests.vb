@@ -1,24 +1,19 @@
 <Collection("app")>
 Public Class SecondaryTests
-    Implements IDisposable
-    Private ReadOnly app As AppFixture
+    Inherits CameraTest
 
     Public Sub New(app As AppFixture)
-        Me.app = app
-        app.OpenBehindCheck(1280, 960)
+        MyBase.New(app, 4)
         app.OpenSecondBehindCheck()
-        app.DefaultSaveChoices()
-        app.OnUi(Sub() app.Form.ComboBox文件类型.SelectedIndex = 4)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Protected Overrides Sub Reset()
         app.OnUi(Sub()
                      app.Form.CheckBox与主画合并.Checked = False
                      app.Form.CheckBox上下合并.Checked = False
                      app.Form.CheckBox左右合并.Checked = False
                      app.Form.TabControl1.SelectedTab = app.Form.TabPage1
                  End Sub)
-        app.DefaultSaveChoices()
     End Sub
 
     ''' <summary>The stand-in's second camera: a white page on a blue desk.</summary>

@@ -1,18 +1,9 @@
 <Collection("app")>
 Public Class ShootingTests
-    Implements IDisposable
-    Private ReadOnly app As AppFixture
+    Inherits CameraTest
 
     Public Sub New(app As AppFixture)
-        Me.app = app
-        app.OpenBehindCheck(1280, 960)
-        app.DefaultSaveChoices()
-        app.OnUi(Sub() app.Form.ComboBox文件类型.SelectedIndex = 4)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        app.Scene(Nothing)
-        app.DefaultSaveChoices()
+        MyBase.New(app, 4)
     End Sub
 
     Private Function Listed() As Integer
