@@ -14,6 +14,7 @@ Public Class AppFixture
     Public ReadOnly Answers As New Queue(Of String)
     ' Exceptions that reached the main window's message loop.
     Public ReadOnly Errors As New List(Of String)
+    Private ReadOnly answered As New HashSet(Of Form)
     Public Form As Global.VelroTro.VelroTro
     ' What the start showed: the messages and the main camera list, and whether a camera opened.
     Public ReadOnly StartIni As String
@@ -62,8 +63,8 @@ Public Class AppFixture
                     Messages.Add(CStr(open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(open)))
                 End SyncLock
                 open.Close()
-            ElseIf open.GetType().Name = "DialogForm" AndAlso open.Visible AndAlso open.AcceptButton IsNot Nothing Then
-                ' The print dialog: OK.
+            ElseIf open.GetType().Name = "DialogForm" AndAlso open.Visible AndAlso open.AcceptButton IsNot Nothing AndAlso answered.Add(open) Then
+                ' The print dialog: OK, once.
                 open.AcceptButton.PerformClick()
             ElseIf (TypeOf open Is Global.VelroTro.InputFileName OrElse TypeOf open Is Global.VelroTro.InputPassword) AndAlso open.Visible Then
                 open.Controls("TextBox1").Text = If(Answers.Count > 0, Answers.Dequeue(), "")

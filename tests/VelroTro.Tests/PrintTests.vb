@@ -58,4 +58,16 @@ Public Class PrintTests
         Dim stretched As SizeF = Printed(Sub() app.OnUi(Sub() app.Form.Button打印.PerformClick()))
         Assert.True(stretched.Width > 0.9 AndAlso stretched.Height > 0.9, stretched.ToString())
     End Sub
+
+    <Fact>
+    Public Sub PrintMenuPrintsTheSelectedFile()
+        Dim path As String = app.Capture()
+        app.OnUi(Sub()
+                     For Each item As ListViewItem In app.Form.ListView1.Items
+                         item.Selected = item.Name = path
+                     Next
+                 End Sub)
+        Dim size As SizeF = Printed(Sub() app.Form.BeginInvoke(New Action(Sub() app.Form.ToolStripMenuItem1.PerformClick())))
+        Assert.InRange(size.Width, 0.5, 0.58)
+    End Sub
 End Class
