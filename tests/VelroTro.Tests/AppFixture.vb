@@ -159,6 +159,33 @@ Public Class AppFixture
         Return OnUi(Function() Form.ListView1.Items(Form.ListView1.Items.Count - 1).Name)
     End Function
 
+    ''' <summary>Saves a capture and selects it alone in the file list; returns its path.</summary>
+    Public Function CaptureSelected() As String
+        Dim path As String = Capture()
+        OnUi(Sub()
+                 For Each item As ListViewItem In Form.ListView1.Items
+                     item.Selected = item.Name = path
+                 Next
+             End Sub)
+        Return path
+    End Function
+
+    ''' <summary>
+    ''' Runs the test with the settings file of the start edited and read again (getConfigParameter),
+    ''' then puts the file of the start back and reads it.
+    ''' </summary>
+    Public Sub WithSettings(edit As Func(Of String, String), test As Action)
+        Dim ini As String = Home & "\RalretraOFFICESET.ini"
+        File.WriteAllText(ini, edit(StartIni))
+        Try
+            OnUi(Sub() Form.getConfigParameter())
+            test()
+        Finally
+            File.WriteAllText(ini, StartIni)
+            OnUi(Sub() Form.getConfigParameter())
+        End Try
+    End Sub
+
     ''' <summary>The save choices back to the defaults of a first start.</summary>
     Public Sub DefaultSaveChoices()
         OnUi(Sub()

@@ -6,20 +6,9 @@ Public Class FileListTests
         MyBase.New(app, 1)
     End Sub
 
-    ''' <summary>Saves a capture and selects it alone in the list.</summary>
-    Private Function SelectNewCapture() As String
-        Dim path As String = app.Capture()
-        app.OnUi(Sub()
-                     For Each item As ListViewItem In app.Form.ListView1.Items
-                         item.Selected = item.Name = path
-                     Next
-                 End Sub)
-        Return path
-    End Function
-
     <Fact>
     Public Sub DeleteRemovesTheFileAndItsItem()
-        Dim path As String = SelectNewCapture()
+        Dim path As String = app.CaptureSelected()
         Dim count As Integer = app.OnUi(Function() app.Form.ListView1.Items.Count)
         app.OnUi(Sub() app.Form.删除ToolStripMenuItem.PerformClick())
         Assert.False(File.Exists(path))
@@ -37,7 +26,7 @@ Public Class FileListTests
         Dim path As String = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", bin & ":" & path)
         Try
-            Dim saved As String = SelectNewCapture()
+            Dim saved As String = app.CaptureSelected()
             app.OnUi(Sub() app.Form.打开ToolStripMenuItem.PerformClick())
             AppFixture.WaitFor(Function() File.Exists(bin & "/opened") AndAlso File.ReadAllText(bin & "/opened") <> "")
             Assert.Equal(saved, File.ReadAllText(bin & "/opened"))
@@ -48,7 +37,7 @@ Public Class FileListTests
 
     <Fact>
     Public Sub CopyPutsTheFileOnTheClipboard()
-        Dim path As String = SelectNewCapture()
+        Dim path As String = app.CaptureSelected()
         app.OnUi(Sub() app.Form.复制ToolStripMenuItem.PerformClick())
         Dim names As String() = app.OnUi(Function() CType(Clipboard.GetDataObject().GetData("FileNameW"), String()))
         Assert.Equal({path}, names)
@@ -56,7 +45,7 @@ Public Class FileListTests
 
     <Fact>
     Public Sub RenameRenamesTheFileOnDisk()
-        Dim path As String = SelectNewCapture()
+        Dim path As String = app.CaptureSelected()
         app.OnUi(Sub() app.Form.重命名ToolStripMenuItem.PerformClick())
         Dim index As Integer = app.OnUi(Function() app.Form.ListView1.SelectedItems(0).Index)
         app.Call("ListView1_AfterLabelEdit", app.Form.ListView1, New LabelEditEventArgs(index, "renamed-page.jpg"))

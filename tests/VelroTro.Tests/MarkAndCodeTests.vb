@@ -98,19 +98,14 @@ Public Class MarkAndCodeTests
                                          Next
                                      End Using
                                  End Sub)
-        Dim ini As String = AppFixture.Home & "\RalretraOFFICESET.ini"
-        File.WriteAllText(ini, app.StartIni.Replace("isCheckDir=0", "isCheckDir=1"))
-        Try
-            app.OnUi(Sub() app.Form.getConfigParameter())
-            app.OnUi(Sub() app.Form.ComboBox文件类型.SelectedIndex = 4)
-            Dim path As String = app.Capture()
-            Using img As New Bitmap(path)
-                Assert.True(img.GetPixel(50, 50).GetBrightness() < 0.2, "the corner mark back at the top left")
-                Assert.True(img.GetPixel(1230, 910).GetBrightness() > 0.8)
-            End Using
-        Finally
-            File.WriteAllText(ini, app.StartIni)
-            app.OnUi(Sub() app.Form.getConfigParameter())
-        End Try
+        app.WithSettings(Function(ini) ini.Replace("isCheckDir=0", "isCheckDir=1"),
+                         Sub()
+                             app.OnUi(Sub() app.Form.ComboBox文件类型.SelectedIndex = 4)
+                             Dim path As String = app.Capture()
+                             Using img As New Bitmap(path)
+                                 Assert.True(img.GetPixel(50, 50).GetBrightness() < 0.2, "the corner mark back at the top left")
+                                 Assert.True(img.GetPixel(1230, 910).GetBrightness() > 0.8)
+                             End Using
+                         End Sub)
     End Sub
 End Class

@@ -61,12 +61,7 @@ Public Class PrintTests
 
     <Fact>
     Public Sub PrintMenuPrintsTheSelectedFile()
-        Dim path As String = app.Capture()
-        app.OnUi(Sub()
-                     For Each item As ListViewItem In app.Form.ListView1.Items
-                         item.Selected = item.Name = path
-                     Next
-                 End Sub)
+        app.CaptureSelected()
         Dim size As SizeF = Printed(Sub() app.Form.BeginInvoke(New Action(Sub() app.Form.ToolStripMenuItem1.PerformClick())))
         Assert.InRange(size.Width, 0.5, 0.58)
     End Sub

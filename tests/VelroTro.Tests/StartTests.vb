@@ -20,16 +20,11 @@ Public Class StartTests
 
     <Fact>
     Public Sub SecondStartReadsTheSettingsFileBack()
-        Dim ini As String = AppFixture.Home & "\RalretraOFFICESET.ini"
-        File.WriteAllText(ini, app.StartIni.Replace("NameRule=IMG", "NameRule=Scan").Replace("FileIndex=1", "FileIndex=4").Replace("DelBackCol=False", "DelBackCol=True"))
-        Try
-            app.OnUi(Sub() app.Form.getConfigParameter())
-            Assert.Equal("Scan", app.Field("Config").命名规则)
-            Assert.Equal(4, app.OnUi(Function() app.Form.ComboBox文件类型.SelectedIndex))
-            Assert.True(app.Field("Config").isDelBackCol)
-        Finally
-            File.WriteAllText(ini, app.StartIni)
-            app.OnUi(Sub() app.Form.getConfigParameter())
-        End Try
+        app.WithSettings(Function(ini) ini.Replace("NameRule=IMG", "NameRule=Scan").Replace("FileIndex=1", "FileIndex=4").Replace("DelBackCol=False", "DelBackCol=True"),
+                         Sub()
+                             Assert.Equal("Scan", app.Field("Config").命名规则)
+                             Assert.Equal(4, app.OnUi(Function() app.Form.ComboBox文件类型.SelectedIndex))
+                             Assert.True(app.Field("Config").isDelBackCol)
+                         End Sub)
     End Sub
 End Class
