@@ -63,8 +63,8 @@ Public Class AppFixture
                     Messages.Add(CStr(open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(open)))
                 End SyncLock
                 open.Close()
-            ElseIf open.GetType().Name = "DialogForm" AndAlso open.Visible AndAlso open.AcceptButton IsNot Nothing AndAlso answered.Add(open) Then
-                ' The print dialog: OK, once.
+            ElseIf open.GetType().Name = "DialogForm" AndAlso open.Visible AndAlso open.AcceptButton IsNot Nothing AndAlso Not open.Controls.OfType(Of TreeView).Any() AndAlso answered.Add(open) Then
+                ' The print dialog (not the folder dialog, which the test answers): OK, once.
                 open.AcceptButton.PerformClick()
             ElseIf (TypeOf open Is Global.VelroTro.InputFileName OrElse TypeOf open Is Global.VelroTro.InputPassword) AndAlso open.Visible Then
                 open.Controls("TextBox1").Text = If(Answers.Count > 0, Answers.Dequeue(), "")

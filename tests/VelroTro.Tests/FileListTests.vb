@@ -54,4 +54,24 @@ Public Class FileListTests
         Assert.True(File.Exists(renamed))
         Assert.Equal(renamed, app.OnUi(Function() app.Form.ListView1.Items(index).Name))
     End Sub
+
+    <Fact>
+    Public Sub BrowseChoosesTheFolderCapturesGoToAndAStartGoesBackToTheDefault()
+        Dim chosen As String = AppFixture.Home & "/chosen"
+        Directory.CreateDirectory(chosen)
+        app.Form.BeginInvoke(New Action(Sub() app.Form.Button浏览.PerformClick()))
+        Dim folderDialog As Func(Of Form) = Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.Controls.OfType(Of TreeView).Any())
+        AppFixture.WaitFor(Function() app.OnUi(folderDialog) IsNot Nothing)
+        app.OnUi(Sub()
+                     GetType(FolderBrowserDialog).GetField("selectedPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(app.Form.FolderBrowserDialog1, chosen)
+                     folderDialog().AcceptButton.PerformClick()
+                 End Sub)
+        AppFixture.WaitFor(Function() app.OnUi(Function() app.Form.TextBox文件目录.Text) = chosen)
+        Assert.Equal(chosen, Microsoft.Win32.Registry.CurrentUser.OpenSubKey("ljbpathconfig").GetValue("savepath"))
+        Assert.StartsWith(chosen & "\", app.Capture())
+        ' On a start ReadRegistry2 keeps the stored folder only on a drive (C:\...), which a Linux
+        ' path never is: the Documents folder again.
+        app.OnUi(Sub() app.Form.ConfigInit())
+        Assert.Equal(AppFixture.Home & "\MyIMG", app.OnUi(Function() app.Form.TextBox文件目录.Text))
+    End Sub
 End Class
