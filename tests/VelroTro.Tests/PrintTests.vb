@@ -65,4 +65,36 @@ Public Class PrintTests
         Dim size As SizeF = Printed(Sub() app.Form.BeginInvoke(New Action(Sub() app.Form.ToolStripMenuItem1.PerformClick())))
         Assert.InRange(size.Width, 0.5, 0.58)
     End Sub
+
+    <Fact>
+    Public Sub PrintPreviewShowsTheSelectedFileOnItsSheet()
+        app.CaptureSelected()
+        app.Form.BeginInvoke(New Action(Sub() app.Form.ToolStripMenuItem2.PerformClick()))
+        AppFixture.WaitFor(Function() app.OnUi(Function() app.Form.PrintPreviewDialog1.Visible))
+        Try
+            ' The whole sheet in view, as its zoom button gives it.
+            app.OnUi(Sub() app.Form.PrintPreviewDialog1.PrintPreviewControl.Zoom = 0.25)
+            Threading.Thread.Sleep(1500)
+            Dim dark As Integer = app.OnUi(Function()
+                                               Dim control As Control = app.Form.PrintPreviewDialog1.PrintPreviewControl
+                                               Using shot As New Bitmap(control.Width, control.Height), g As Graphics = Graphics.FromImage(shot)
+                                                   g.CopyFromScreen(control.PointToScreen(Point.Empty), Point.Empty, shot.Size)
+                                                   Dim n As Integer = 0
+                                                   For y = 0 To shot.Height - 1
+                                                       For x = 0 To shot.Width - 1
+                                                           If shot.GetPixel(x, y).GetBrightness() < 0.3 Then n += 1
+                                                       Next
+                                                   Next
+                                                   Return n
+                                               End Using
+                                           End Function)
+            Assert.True(dark > 1000, "the capture's desk on the sheet: " & dark)
+        Finally
+            app.OnUi(Sub()
+                         app.Form.PrintPreviewDialog1.Close()
+                         ' Mono's preview leaves its own controller on the document; the next printout needs a printing one.
+                         app.Form.PrintDocument1.PrintController = New Drawing.Printing.StandardPrintController()
+                     End Sub)
+        End Try
+    End Sub
 End Class
