@@ -159,6 +159,18 @@ Public Class AppFixture
         Return OnUi(Function() Form.ListView1.Items(Form.ListView1.Items.Count - 1).Name)
     End Function
 
+    ''' <summary>The control as it shows on the screen.</summary>
+    Public Function OnScreen(control As Func(Of Control)) As Bitmap
+        Return OnUi(Function()
+                        Dim shown As Control = control()
+                        Dim shot As New Bitmap(shown.ClientSize.Width, shown.ClientSize.Height)
+                        Using g As Graphics = Graphics.FromImage(shot)
+                            g.CopyFromScreen(shown.PointToScreen(Point.Empty), Point.Empty, shot.Size)
+                        End Using
+                        Return shot
+                    End Function)
+    End Function
+
     ''' <summary>Saves a capture and selects it alone in the file list; returns its path.</summary>
     Public Function CaptureSelected() As String
         Dim path As String = Capture()

@@ -10,13 +10,7 @@ Public Class PreviewTests
     ''' <summary>Panel11 as it shows on the screen after the next frames.</summary>
     Private Function Preview() As Bitmap
         app.NextFrames(2)
-        Return app.OnUi(Function()
-                            Dim shot As New Bitmap(app.Form.Panel11.ClientSize.Width, app.Form.Panel11.ClientSize.Height)
-                            Using g As Graphics = Graphics.FromImage(shot)
-                                g.CopyFromScreen(app.Form.Panel11.PointToScreen(Point.Empty), Point.Empty, shot.Size)
-                            End Using
-                            Return shot
-                        End Function)
+        Return app.OnScreen(Function() app.Form.Panel11)
     End Function
 
     ''' <summary>The box of the preview that holds picture rather than the panel's background.</summary>

@@ -75,19 +75,14 @@ Public Class PrintTests
             ' The whole sheet in view, as its zoom button gives it.
             app.OnUi(Sub() app.Form.PrintPreviewDialog1.PrintPreviewControl.Zoom = 0.25)
             Threading.Thread.Sleep(1500)
-            Dim dark As Integer = app.OnUi(Function()
-                                               Dim control As Control = app.Form.PrintPreviewDialog1.PrintPreviewControl
-                                               Using shot As New Bitmap(control.Width, control.Height), g As Graphics = Graphics.FromImage(shot)
-                                                   g.CopyFromScreen(control.PointToScreen(Point.Empty), Point.Empty, shot.Size)
-                                                   Dim n As Integer = 0
-                                                   For y = 0 To shot.Height - 1
-                                                       For x = 0 To shot.Width - 1
-                                                           If shot.GetPixel(x, y).GetBrightness() < 0.3 Then n += 1
-                                                       Next
-                                                   Next
-                                                   Return n
-                                               End Using
-                                           End Function)
+            Dim dark As Integer = 0
+            Using shot As Bitmap = app.OnScreen(Function() app.Form.PrintPreviewDialog1.PrintPreviewControl)
+                For y = 0 To shot.Height - 1
+                    For x = 0 To shot.Width - 1
+                        If shot.GetPixel(x, y).GetBrightness() < 0.3 Then dark += 1
+                    Next
+                Next
+            End Using
             Assert.True(dark > 1000, "the capture's desk on the sheet: " & dark)
         Finally
             app.OnUi(Sub()

@@ -23,14 +23,7 @@ Public Class SecondaryTests
 
     <Fact>
     Public Sub SecondaryPictureShowsInPanel10()
-        Dim shot As Bitmap = app.OnUi(Function()
-                                          Dim panel As Panel = app.Form.Panel10
-                                          Dim bmp As New Bitmap(panel.Width, panel.Height)
-                                          Using g As Graphics = Graphics.FromImage(bmp)
-                                              g.CopyFromScreen(panel.PointToScreen(Point.Empty), Point.Empty, bmp.Size)
-                                          End Using
-                                          Return bmp
-                                      End Function)
+        Dim shot As Bitmap = app.OnScreen(Function() app.Form.Panel10)
         Assert.True(app.OnUi(Function() app.Form.Panel10.Visible))
         Assert.True(SecondDesk(shot.GetPixel(3, 3)), "desk")
         Dim bright As Integer = 0
