@@ -7,7 +7,7 @@ Public Module FilePropertie
     ''' </summary>
     Public isOpen As Boolean
 
-    Private Declare Auto Function SHObjectProperties Lib "shell32.dll" (ByVal hwnd As IntPtr, ByVal type As Integer, ByVal name As String, ByVal page As String) As Boolean
+    Private Declare Auto Function SHObjectProperties Lib "shell32.dll" (ByVal hwnd As IntPtr, ByVal type As Integer, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPTStr)> ByVal name As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPTStr)> ByVal page As String) As Boolean
 
     Public Function ShowPropertie(ByVal hwnd As IntPtr, ByVal path As String) As Boolean
         Const SHOP_FILEPATH As Integer = 2

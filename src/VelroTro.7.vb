@@ -113,7 +113,11 @@ Partial Public Class VelroTro
         AddHandler PrintDocument1.PrintPage, AddressOf PrintDocument1_PrintPage
         PrintPreviewDialog1.PrintPreviewControl.Zoom = 1    '//设置预览时缩放的百分比
         PrintPreviewDialog1.WindowState = FormWindowState.Normal
-        If PrintPreviewDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+        Dim printController As Printing.PrintController = PrintDocument1.PrintController
+        Dim result As DialogResult = PrintPreviewDialog1.ShowDialog
+        ' Mono's preview leaves its own controller on the document; printing needs the one it had.
+        PrintDocument1.PrintController = printController
+        If result = Windows.Forms.DialogResult.OK Then
             PrintDocument1.Print()
         End If
     End Sub

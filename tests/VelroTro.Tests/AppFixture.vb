@@ -57,6 +57,7 @@ Public Class AppFixture
     End Sub
 
     Private Sub AnswerDialogs(sender As Object, e As EventArgs)
+        answered.RemoveWhere(Function(f) Not f.Visible)
         For Each open As Form In Application.OpenForms.Cast(Of Form).ToList()
             If open.GetType().Name = "MessageBoxForm" Then
                 SyncLock Messages

@@ -74,4 +74,35 @@ Public Class FileListTests
         app.OnUi(Sub() app.Form.ConfigInit())
         Assert.Equal(AppFixture.Home & "\MyIMG", app.OnUi(Function() app.Form.TextBox文件目录.Text))
     End Sub
+
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Shared Function dup(fd As Integer) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Shared Function dup2(fd As Integer, fd2 As Integer) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Shared Function close(fd As Integer) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libc", EntryPoint:="open")>
+    Private Shared Function openFile(path As String, flags As Integer, mode As Integer) As Integer
+    End Function
+
+    <Fact>
+    Public Sub PropertiesShowTheSelectedFilesProperties()
+        Dim path As String = app.CaptureSelected()
+        ' The shell32 stand-in writes the properties to standard error: here into a file.
+        Dim sheet As String = AppFixture.Home & "/properties.txt"
+        Dim saved As Integer = dup(2)
+        Dim fd As Integer = openFile(sheet, &H241, &O644)
+        dup2(fd, 2)
+        Try
+            app.OnUi(Sub() app.Form.属性ToolStripMenuItem.PerformClick())
+        Finally
+            dup2(saved, 2)
+            close(fd)
+            close(saved)
+        End Try
+        Assert.StartsWith(path & ": " & New FileInfo(path).Length & " bytes", File.ReadAllText(sheet))
+    End Sub
 End Class

@@ -67,7 +67,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub PrintPreviewShowsTheSelectedFileOnItsSheet()
+    Public Sub PrintPreviewShowsTheSelectedFileOnItsSheetAndPrintingStillPrintsAfterIt()
         app.CaptureSelected()
         app.Form.BeginInvoke(New Action(Sub() app.Form.ToolStripMenuItem2.PerformClick()))
         AppFixture.WaitFor(Function() app.OnUi(Function() app.Form.PrintPreviewDialog1.Visible))
@@ -85,11 +85,9 @@ Public Class PrintTests
             End Using
             Assert.True(dark > 1000, "the capture's desk on the sheet: " & dark)
         Finally
-            app.OnUi(Sub()
-                         app.Form.PrintPreviewDialog1.Close()
-                         ' Mono's preview leaves its own controller on the document; the next printout needs a printing one.
-                         app.Form.PrintDocument1.PrintController = New Drawing.Printing.StandardPrintController()
-                     End Sub)
+            app.OnUi(Sub() app.Form.PrintPreviewDialog1.Close())
         End Try
+        Dim size As SizeF = Printed(Sub() app.Form.BeginInvoke(New Action(Sub() app.Form.ToolStripMenuItem1.PerformClick())))
+        Assert.InRange(size.Width, 0.5, 0.58)
     End Sub
 End Class
