@@ -7,6 +7,13 @@ Public Class FileListTests
     End Sub
 
     <Fact>
+    Public Sub SelectAllSelectsEveryFile()
+        app.CaptureSelected()
+        app.OnUi(Sub() app.Form.ToolStripMenuItem全选.PerformClick())
+        Assert.Equal(app.OnUi(Function() app.Form.ListView1.Items.Count), app.OnUi(Function() app.Form.ListView1.SelectedItems.Count))
+    End Sub
+
+    <Fact>
     Public Sub DeleteRemovesTheFileAndItsItem()
         Dim path As String = app.CaptureSelected()
         Dim count As Integer = app.OnUi(Function() app.Form.ListView1.Items.Count)

@@ -69,6 +69,7 @@ Public Class PrintTests
     <Fact>
     Public Sub PrintPreviewShowsTheSelectedFileOnItsSheetAndPrintingStillPrintsAfterIt()
         app.CaptureSelected()
+        Dim printing As Object = app.OnUi(Function() app.Form.PrintDocument1.PrintController)
         app.Form.BeginInvoke(New Action(Sub() app.Form.ToolStripMenuItem2.PerformClick()))
         AppFixture.WaitFor(Function() app.OnUi(Function() app.Form.PrintPreviewDialog1.Visible))
         Try
@@ -87,6 +88,8 @@ Public Class PrintTests
         Finally
             app.OnUi(Sub() app.Form.PrintPreviewDialog1.Close())
         End Try
+        ' Once the preview has returned, the document prints with its own controller again.
+        AppFixture.WaitFor(Function() app.OnUi(Function() app.Form.PrintDocument1.PrintController) Is printing)
         Dim size As SizeF = Printed(Sub() app.Form.BeginInvoke(New Action(Sub() app.Form.ToolStripMenuItem1.PerformClick())))
         Assert.InRange(size.Width, 0.5, 0.58)
     End Sub
