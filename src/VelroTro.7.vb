@@ -110,12 +110,14 @@ Partial Public Class VelroTro
             If Strings.Right(item.Text, 3).ToLower = "pdf" Then MsgBox("暂不支持PDF文件打印预览") : Exit Sub
         Next
         PrintPreviewDialog1.Document = PrintDocument1
-        AddHandler PrintDocument1.PrintPage, AddressOf PrintDocument1_PrintPage
         PrintPreviewDialog1.PrintPreviewControl.Zoom = 1    '//设置预览时缩放的百分比
         PrintPreviewDialog1.WindowState = FormWindowState.Normal
+        ' Mono's preview prints through a controller with a status dialog that it finds on the
+        ' document (a print dialog leaves one there) and leaves its own there: it finds none, and
+        ' printing gets back the one the document had.
         Dim printController As Printing.PrintController = PrintDocument1.PrintController
+        PrintDocument1.PrintController = Nothing
         Dim result As DialogResult = PrintPreviewDialog1.ShowDialog
-        ' Mono's preview leaves its own controller on the document; printing needs the one it had.
         PrintDocument1.PrintController = printController
         If result = Windows.Forms.DialogResult.OK Then
             PrintDocument1.Print()

@@ -6,6 +6,8 @@
 Public Class PrintTests
     Inherits CameraTest
     Private ReadOnly printouts As String
+    ' The PDF of the last printout.
+    Private printout As String
 
     Public Sub New(app As AppFixture)
         MyBase.New(app, 1)
@@ -25,14 +27,13 @@ Public Class PrintTests
     Private Function Printed(job As Action) As SizeF
         Dim before As String() = Directory.GetFiles(printouts)
         job()
-        Dim pdf As String = Nothing
         AppFixture.WaitFor(Function()
-                               pdf = Directory.GetFiles(printouts).Except(before).FirstOrDefault()
-                               Return pdf IsNot Nothing AndAlso New FileInfo(pdf).Length > 0
+                               printout = Directory.GetFiles(printouts).Except(before).FirstOrDefault()
+                               Return printout IsNot Nothing AndAlso New FileInfo(printout).Length > 0
                            End Function, 60)
         Threading.Thread.Sleep(500)
         Dim png As String = AppFixture.Home & "/printout"
-        Process.Start("pdftoppm", "-r 30 -png -singlefile """ & pdf & """ " & png).WaitForExit()
+        Process.Start("pdftoppm", "-r 30 -png -singlefile """ & printout & """ " & png).WaitForExit()
         Using page As New Bitmap(png & ".png")
             Dim left = page.Width, top = page.Height, right = 0, bottom = 0
             For y = 0 To page.Height - 1
@@ -67,8 +68,10 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub PrintPreviewShowsTheSelectedFileOnItsSheetAndPrintingStillPrintsAfterIt()
+    Public Sub PreviewAfterAPrintShowsTheSheetWithoutAJobAndACopyAfterItPrintsTheNewCaptureOnce()
         app.CaptureSelected()
+        Printed(Sub() app.Form.BeginInvoke(New Action(Sub() app.Form.ToolStripMenuItem1.PerformClick())))
+        Dim jobs As String() = Directory.GetFiles(printouts)
         Dim printing As Object = app.OnUi(Function() app.Form.PrintDocument1.PrintController)
         app.Form.BeginInvoke(New Action(Sub() app.Form.ToolStripMenuItem2.PerformClick()))
         AppFixture.WaitFor(Function() app.OnUi(Function() app.Form.PrintPreviewDialog1.Visible))
@@ -90,7 +93,14 @@ Public Class PrintTests
         End Try
         ' Once the preview has returned, the document prints with its own controller again.
         AppFixture.WaitFor(Function() app.OnUi(Function() app.Form.PrintDocument1.PrintController) Is printing)
-        Dim size As SizeF = Printed(Sub() app.Form.BeginInvoke(New Action(Sub() app.Form.ToolStripMenuItem1.PerformClick())))
-        Assert.InRange(size.Width, 0.5, 0.58)
+        Threading.Thread.Sleep(3000)
+        Assert.Equal(jobs, Directory.GetFiles(printouts))
+        ' 复印 of a white sheet: the new capture alone, once.
+        app.Scene("white", Sub(g) g.Clear(Color.White))
+        app.OnUi(Sub() app.Form.TabControl1.SelectedTab = app.Form.TabPage2)
+        Printed(Sub() app.OnUi(Sub() app.Form.Button打印.PerformClick()))
+        Dim list As Process = Process.Start(New ProcessStartInfo("pdfimages", "-list """ & printout & """") With {.RedirectStandardOutput = True, .UseShellExecute = False})
+        Dim images As String() = list.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal(3, images.Length)
     End Sub
 End Class
