@@ -6,5 +6,6 @@ Public Class InputPassword
 
     Private Sub InputPassword_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
         PasswordStr = TextBox1.Text
+        TextBox1.Text = ""
     End Sub
 End Class

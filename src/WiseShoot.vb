@@ -43,6 +43,7 @@ Public Class WiseShoot
             isStop = True
             Button暂停.Text = "继续"
         End If
+        VelroTro.Timer智能连拍.Enabled = Not isStop
 
     End Sub
 
@@ -115,6 +116,7 @@ Public Class WiseShoot
 
     Private Sub WiseShoot_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         VelroTro.isWiseShoot = False
+        VelroTro.Timer智能连拍.Enabled = False
         ' Runs on every close path, not only Button关闭.
         Call control_enable()
     End Sub

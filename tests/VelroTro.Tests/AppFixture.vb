@@ -68,7 +68,8 @@ Public Class AppFixture
                 ' The print dialog (not the folder dialog, which the test answers): OK, once.
                 open.AcceptButton.PerformClick()
             ElseIf (TypeOf open Is Global.VelroTro.InputFileName OrElse TypeOf open Is Global.VelroTro.InputPassword) AndAlso open.Visible Then
-                open.Controls("TextBox1").Text = If(Answers.Count > 0, Answers.Dequeue(), "")
+                ' Typed after what the box holds.
+                CType(open.Controls("TextBox1"), TextBox).AppendText(If(Answers.Count > 0, Answers.Dequeue(), ""))
                 open.DialogResult = DialogResult.OK
             End If
         Next

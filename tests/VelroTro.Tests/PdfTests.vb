@@ -39,17 +39,20 @@ Public Class PdfTests
     End Sub
 
     <Fact>
-    Public Sub EncryptedPdfOpensOnlyWithThePassword()
+    Public Sub EachEncryptedPdfOpensOnlyWithItsOwnPassword()
         app.Answers.Enqueue("s3cret")
+        app.Answers.Enqueue("pw2")
         app.OnUi(Sub()
                      app.Form.ComboBox文件类型.SelectedIndex = 3
                      app.Form.CheckBoxPDF加密.Checked = True
                  End Sub)
-        Dim path As String = app.Capture()
-        Assert.ThrowsAny(Of Exception)(Sub() PdfReader.Open(path, PdfDocumentOpenMode.Import).Dispose())
-        Using pdf = PdfReader.Open(path, "s3cret", PdfDocumentOpenMode.Import)
+        Dim first As String = app.Capture()
+        Dim second As String = app.Capture()
+        Assert.ThrowsAny(Of Exception)(Sub() PdfReader.Open(first, PdfDocumentOpenMode.Import).Dispose())
+        Using pdf = PdfReader.Open(first, "s3cret", PdfDocumentOpenMode.Import)
             Assert.Equal(1, pdf.PageCount)
         End Using
+        PdfReader.Open(second, "pw2", PdfDocumentOpenMode.Import).Dispose()
     End Sub
 
     <Fact>

@@ -44,16 +44,21 @@ Public Class ShootingTests
         Threading.Thread.Sleep(4000)
         Assert.Equal(before + 1, Listed())
         Assert.Equal("拍照完成，请换纸", app.OnUi(Function() wise.Label3.Text))
-        ' Another page goes under the camera.
+        ' Paused, another page goes under the camera: it is taken once 继续 is pressed.
+        app.OnUi(Sub() wise.Button暂停.PerformClick())
         app.Scene("page-b", page(170))
+        Threading.Thread.Sleep(4000)
+        Assert.Equal(before + 1, Listed())
+        app.OnUi(Sub() wise.Button暂停.PerformClick())
         AppFixture.WaitFor(Function() Listed() = before + 2)
         Threading.Thread.Sleep(4000)
         Assert.Equal(before + 2, Listed())
         Assert.Equal("2", app.OnUi(Function() wise.Label2.Text))
-        app.OnUi(Sub()
-                     wise.Button停止.PerformClick()
-                     wise.Close()
-                 End Sub)
+        ' Closed by its title bar while shooting: no more shots.
+        app.OnUi(Sub() wise.Close())
+        app.Scene("page-a", page(250))
+        Threading.Thread.Sleep(4000)
+        Assert.Equal(before + 2, Listed())
         Assert.True(app.OnUi(Function() app.Form.Button主头拍照.Enabled))
         Assert.False(CBool(app.Field("isWiseShoot")))
     End Sub
