@@ -279,14 +279,19 @@ Partial Public Class VelroTro
     ''' 重命名: the file on disk takes the edited text as its name; the item keeps the new path.
     ''' </summary>
     Private Sub ListView1_AfterLabelEdit(ByVal sender As Object, ByVal e As LabelEditEventArgs) Handles ListView1.AfterLabelEdit
-        If e.Label Is Nothing OrElse e.Label = oldFilenName Then Exit Sub
+        If e.Label Is Nothing Then Exit Sub
+        ' Mono's label-edit box hands the label on with the line breaks of the Enter key. The item
+        ' shows the name this sets, not the edited text; an empty or unchanged name changes nothing.
+        Dim label As String = e.Label.Replace(vbCr, "").Replace(vbLf, "")
+        e.CancelEdit = True
+        If label = "" OrElse label = oldFilenName Then Exit Sub
         Dim item As ListViewItem = ListView1.Items(e.Item)
-        Dim newPath As String = renameFolder & e.Label
+        Dim newPath As String = renameFolder & label
         Try
             File.Move(item.Name, newPath)
             item.Name = newPath
+            item.Text = label
         Catch ex As Exception
-            e.CancelEdit = True
             MsgBox(ex.Message)
         End Try
     End Sub

@@ -15,6 +15,9 @@ Partial Public Class VelroTro
     Inherits System.Windows.Forms.Form
 #Region"摄像头初始化及设定事件"
     Private Sub Scan_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        ' Mono's label-edit box of the file list is a control of the form, so its keys come here
+        ' too (on Windows the list's own edit box keeps them): they rename, they do not capture.
+        If ListView1.Contains(ActiveControl) Then Exit Sub
         ' KeyValue 123 is F12 and 13 is Enter, so either key requests a capture.
         If e.KeyValue = 123 Or e.KeyValue = 13 Then
             If JoinInMainCam = 1 Then SuitableSize()

@@ -654,6 +654,10 @@ Partial Public Class VelroTro
 
 
         Next
+        ' The items after a removed one keep their image numbers: each takes its own again.
+        For Each lvi In ListView1.Items
+            lvi.ImageIndex = lvi.Index
+        Next
     End Sub
 
     Private Sub 属性ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 属性ToolStripMenuItem.Click

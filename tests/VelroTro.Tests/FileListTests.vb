@@ -14,13 +14,24 @@ Public Class FileListTests
     End Sub
 
     <Fact>
-    Public Sub DeleteRemovesTheFileAndItsItem()
-        Dim path As String = app.CaptureSelected()
+    Public Sub DeleteRemovesTheFileAndItsItemAndTheOthersKeepTheirThumbnails()
+        ' Three shades of grey under the camera; the first capture is deleted.
+        Dim shades As Integer() = {40, 130, 220}
+        For Each shade In shades
+            app.Scene("grey" & shade, Sub(g) g.Clear(Color.FromArgb(shade, shade, shade)))
+            If shade = shades(0) Then app.CaptureSelected() Else app.Capture()
+        Next
+        Dim path As String = app.OnUi(Function() app.Form.ListView1.SelectedItems(0).Name)
         Dim count As Integer = app.OnUi(Function() app.Form.ListView1.Items.Count)
         app.OnUi(Sub() app.Form.删除ToolStripMenuItem.PerformClick())
         Assert.False(File.Exists(path))
         Assert.Equal(count - 1, app.OnUi(Function() app.Form.ListView1.Items.Count))
         Assert.Equal(count - 1, app.OnUi(Function() app.Form.ImageList1.Images.Count))
+        For i As Integer = 1 To 2
+            Dim last As Integer = count - 4 + i
+            Dim shown As Color = app.OnUi(Function() CType(app.Form.ImageList1.Images(app.Form.ListView1.Items(last).ImageIndex), Bitmap).GetPixel(50, 37))
+            Assert.InRange(CInt(shown.R), shades(i) - 30, shades(i) + 30)
+        Next
     End Sub
 
     <Fact>
@@ -51,15 +62,28 @@ Public Class FileListTests
     End Sub
 
     <Fact>
-    Public Sub RenameRenamesTheFileOnDisk()
+    Public Sub RenameByKeyboardGivesTheTypedNameAndAnEmptyNameNothing()
         Dim path As String = app.CaptureSelected()
-        app.OnUi(Sub() app.Form.重命名ToolStripMenuItem.PerformClick())
         Dim index As Integer = app.OnUi(Function() app.Form.ListView1.SelectedItems(0).Index)
-        app.Call("ListView1_AfterLabelEdit", app.Form.ListView1, New LabelEditEventArgs(index, "renamed-page.jpg"))
+        ' 重命名, then the keys (xdotool's words) and Enter on the main window.
+        Dim keys = Sub(typed As String)
+                       app.OnUi(Sub() app.Form.重命名ToolStripMenuItem.PerformClick())
+                       For Each command As String In {"windowfocus " & app.OnUi(Function() app.Form.Handle.ToInt64()), typed, "key Return"}
+                           Process.Start("xdotool", command).WaitForExit()
+                       Next
+                       Threading.Thread.Sleep(1500)
+                   End Sub
+        keys("type renamed-page.jpg")
         Dim renamed As String = AppFixture.Home & "\MyIMG\renamed-page.jpg"
         Assert.False(File.Exists(path))
         Assert.True(File.Exists(renamed))
         Assert.Equal(renamed, app.OnUi(Function() app.Form.ListView1.Items(index).Name))
+        Assert.Equal("renamed-page.jpg", app.OnUi(Function() app.Form.ListView1.Items(index).Text))
+        ' The Enter key took no capture.
+        Assert.Equal(index + 1, app.OnUi(Function() app.Form.ListView1.Items.Count))
+        keys("key BackSpace")
+        Assert.True(File.Exists(renamed))
+        Assert.Equal("renamed-page.jpg", app.OnUi(Function() app.Form.ListView1.Items(index).Text))
     End Sub
 
     <Fact>
