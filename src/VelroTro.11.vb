@@ -353,7 +353,7 @@ Partial Public Class VelroTro
 
         ' Read as 24-bit BGR; each row is stride bytes long including padding, so pixel (x,y)
         ' starts at y*stride + x*3.
-        Dim bmpData As BitmapData = mbmp.LockBits(New Rectangle(0, 0, mbmp.Width, mbmp.Height), ImageLockMode.ReadOnly, PixelFormat.Format24bppRgb)
+        Dim bmpData As BitmapData = mbmp.LockBits(New Rectangle(0, 0, mbmp.Width, mbmp.Height), ImageLockMode.ReadWrite, PixelFormat.Format24bppRgb)
         Dim stride As Integer = bmpData.Stride
         Dim Scan0 As IntPtr = bmpData.Scan0
         Dim len As Integer = (mbmp.Height * stride) - 1

@@ -39,8 +39,23 @@ Public Class CaptureTests
                  End Sub)
     End Sub
 
+    ''' <summary>The resolution a file carries: a BMP's pixels a metre (libgdiplus reads none), else as read.</summary>
+    Private Shared Function Dpi(path As String) As Size
+        If path.EndsWith(".bmp") Then
+            Dim header As Byte() = File.ReadAllBytes(path)
+            Return New Size(CInt(BitConverter.ToInt32(header, 38) * 0.0254), CInt(BitConverter.ToInt32(header, 42) * 0.0254))
+        End If
+        Using img As Image = Image.FromFile(path)
+            Return New Size(CInt(img.HorizontalResolution), CInt(img.VerticalResolution))
+        End Using
+    End Function
+
     <Fact>
-    Public Sub EachFileTypeWritesItsFormat()
+    Public Sub EachFileTypeWritesItsFormatAndTheDpiOfTheBoxes()
+        app.OnUi(Sub()
+                     app.Form.TextBoxXDPI.Text = "300"
+                     app.Form.TextBoxYDPI.Text = "150"
+                 End Sub)
         Dim formats = {ImageFormat.Bmp, ImageFormat.Jpeg, ImageFormat.Tiff, Nothing, ImageFormat.Png, ImageFormat.Gif}
         For index As Integer = 0 To 5
             Dim i As Integer = index
@@ -50,37 +65,45 @@ Public Class CaptureTests
             If formats(i) Is Nothing Then
                 Using pdf = PdfSharp.Pdf.IO.PdfReader.Open(path, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import)
                     Assert.Equal(1, pdf.PageCount)
-                    ' 1280*960 pixels at the 215 dpi of the settings, in points.
-                    Assert.Equal(1280 * 72 / 215, pdf.Pages(0).Width.Point, 0)
+                    ' 1280*960 pixels at 300 dpi, in points.
+                    Assert.Equal(1280 * 72 / 300, pdf.Pages(0).Width.Point, 0)
                 End Using
             Else
                 Using img As Image = Image.FromFile(path)
                     Assert.Equal(formats(i).Guid, img.RawFormat.Guid)
                 End Using
                 AssertCameraPicture(path)
+                ' A GIF holds no resolution.
+                If i <> 5 Then Assert.Equal(New Size(300, 150), Dpi(path))
             End If
         Next
+        app.OnUi(Sub()
+                     app.Form.TextBoxXDPI.Text = "215"
+                     app.Form.TextBoxYDPI.Text = "215"
+                 End Sub)
     End Sub
 
     <Fact>
-    Public Sub GreyAndBlackAndWhiteSaveEightBitPictures()
-        app.OnUi(Sub()
-                     app.Form.ComboBox文件类型.SelectedIndex = 4
-                     app.Form.ComboBox颜色格式.SelectedIndex = 1
-                 End Sub)
-        Dim grey As String = app.Capture()
-        app.OnUi(Sub() app.Form.ComboBox颜色格式.SelectedIndex = 2)
-        Dim blackWhite As String = app.Capture()
-        AssertCameraPicture(grey)
-        AssertCameraPicture(blackWhite)
-        Using img As New Bitmap(grey)
-            Dim c As Color = img.GetPixel(10, 10)
-            Assert.True(c.R = c.G AndAlso c.G = c.B AndAlso c.R > 0 AndAlso c.R < 255, "grey desk")
-        End Using
-        Using img As New Bitmap(blackWhite)
-            Assert.Equal(Color.Black.ToArgb(), img.GetPixel(10, 10).ToArgb())
-            Assert.Equal(Color.White.ToArgb(), img.GetPixel(640, 465).ToArgb())
-        End Using
+    Public Sub GreyAndBlackAndWhiteSaveEightBitPicturesAsPngAndTif()
+        For Each fileType As Integer In {4, 2}
+            app.OnUi(Sub()
+                         app.Form.ComboBox文件类型.SelectedIndex = fileType
+                         app.Form.ComboBox颜色格式.SelectedIndex = 1
+                     End Sub)
+            Dim grey As String = app.Capture()
+            app.OnUi(Sub() app.Form.ComboBox颜色格式.SelectedIndex = 2)
+            Dim blackWhite As String = app.Capture()
+            AssertCameraPicture(grey)
+            AssertCameraPicture(blackWhite)
+            Using img As New Bitmap(grey)
+                Dim c As Color = img.GetPixel(10, 10)
+                Assert.True(c.R = c.G AndAlso c.G = c.B AndAlso c.R > 0 AndAlso c.R < 255, "grey desk")
+            End Using
+            Using img As New Bitmap(blackWhite)
+                Assert.Equal(Color.Black.ToArgb(), img.GetPixel(10, 10).ToArgb())
+                Assert.Equal(Color.White.ToArgb(), img.GetPixel(640, 465).ToArgb())
+            End Using
+        Next
     End Sub
 
     <Fact>

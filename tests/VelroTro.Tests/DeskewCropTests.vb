@@ -9,6 +9,7 @@ Public Class DeskewCropTests
     Protected Overrides Sub Reset()
         app.OnUi(Sub()
                      app.Form.CheckBox自动纠偏.Checked = False
+                     app.Form.CheckBox黑边补白.Checked = False
                      app.Form.RadioButton单图.Checked = True
                  End Sub)
     End Sub
@@ -36,6 +37,27 @@ Public Class DeskewCropTests
             Assert.InRange(img.Height, 690, 725)
             For Each corner In {New Point(8, 8), New Point(img.Width - 9, 8), New Point(8, img.Height - 9), New Point(img.Width - 9, img.Height - 9)}
                 Assert.True(img.GetPixel(corner.X, corner.Y).GetBrightness() > 0.7, "page at " & corner.ToString())
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BlackEdgeFillWhitensTheWedgesOfASkewedPage()
+        ' A page seen at a slant: no rectangle, so its deskewed picture has desk in its corners.
+        app.Scene("skewed-page", Sub(g)
+                                     g.Clear(Color.FromArgb(40, 40, 40))
+                                     g.FillPolygon(Brushes.White, {New Point(320, 180), New Point(980, 240), New Point(940, 800), New Point(300, 760)})
+                                 End Sub)
+        app.OnUi(Sub()
+                     app.Form.CheckBox自动纠偏.Checked = True
+                     app.Form.CheckBox黑边补白.Checked = True
+                 End Sub)
+        app.NextFrames(2)
+        Dim path As String = app.Capture()
+        Using img As New Bitmap(path)
+            Assert.InRange(img.Width, 600, 700)
+            For Each edge In {New Rectangle(0, 0, img.Width, 8), New Rectangle(0, 0, 8, img.Height), New Rectangle(img.Width - 8, 0, 8, img.Height), New Rectangle(0, img.Height - 8, img.Width, 8)}
+                Assert.True(Brightness(path, edge) > 0.98, "white at " & edge.ToString())
             Next
         End Using
     End Sub
