@@ -56,6 +56,12 @@ int GdipCreateBitmapFromScan0(int width, int height, int stride, int format, uns
     return GdipBitmapUnlockBits(*bitmap, &data);
 }
 
+/* A TIFF file's first bytes. */
+static int tiff_magic(const unsigned char *h)
+{
+    return !memcmp(h, "II*", 4) || !memcmp(h, "MM\0*", 4);
+}
+
 /* The image's resolution in a TIFF's tags. */
 static void tiff_resolution(TIFF *tif, void *image)
 {
@@ -146,7 +152,7 @@ static void write_resolution(void *image, const char *path)
             fwrite(rest, 1, size - 33, f);
         }
         free(rest);
-    } else if (n >= 4 && (!memcmp(h, "II*", 4) || !memcmp(h, "MM\0*", 4))) {
+    } else if (n >= 4 && tiff_magic(h)) {
         fclose(f);
         TIFF *tif = TIFFOpen(path, "r+");
         if (tif) {
@@ -166,7 +172,7 @@ static void remember_tiff(void *image, const char *path)
 {
     unsigned char magic[4];
     FILE *f = fopen(path, "rb");
-    int tiff = f && fread(magic, 1, 4, f) == 4 && (!memcmp(magic, "II*", 4) || !memcmp(magic, "MM\0*", 4));
+    int tiff = f && fread(magic, 1, 4, f) == 4 && tiff_magic(magic);
     if (f) fclose(f);
     for (int i = 0; i < 8; i++)
         if (tiffs[i].image == image || (!tiffs[i].image && tiff)) {
