@@ -165,8 +165,9 @@ static void write_resolution(void *image, const char *path)
     fclose(f);
 }
 
-/* The TIFF files saved last, by image, for GdipSaveAddImage. */
+/* The TIFF files saved last, by image, for GdipSaveAddImage; a new one takes the oldest slot. */
 static struct { void *image; char path[4096]; } tiffs[8];
+static int oldest_tiff;
 
 static void remember_tiff(void *image, const char *path)
 {
@@ -174,12 +175,14 @@ static void remember_tiff(void *image, const char *path)
     FILE *f = fopen(path, "rb");
     int tiff = f && fread(magic, 1, 4, f) == 4 && tiff_magic(magic);
     if (f) fclose(f);
-    for (int i = 0; i < 8; i++)
-        if (tiffs[i].image == image || (!tiffs[i].image && tiff)) {
-            tiffs[i].image = tiff ? image : NULL;
-            if (tiff) snprintf(tiffs[i].path, sizeof tiffs[i].path, "%s", path);
-            return;
-        }
+    int i = 0;
+    while (i < 8 && tiffs[i].image != image) i++;
+    if (i == 8) {
+        if (!tiff) return;
+        i = oldest_tiff++ % 8;
+    }
+    tiffs[i].image = tiff ? image : NULL;
+    if (tiff) snprintf(tiffs[i].path, sizeof tiffs[i].path, "%s", path);
 }
 
 int GdipSaveAddImage(void *image, void *page, const void *params)

@@ -61,20 +61,43 @@ Public Class PdfTests
         app.Capture()
         app.OnUi(Sub() app.Form.ComboBox文件类型.SelectedIndex = 4)
         app.Capture()
+        SelectLast(2)
+        Assert.Equal(2, Pages(Merged(app.OnUi(Function() app.Form.ButtonPDF))))
+        Assert.Equal(2, TifPages(Merged(app.OnUi(Function() app.Form.ButtonTIF))))
+    End Sub
+
+    <Fact>
+    Public Sub MergeTifAfterNineTifCapturesHoldsAllItsPages()
+        app.OnUi(Sub()
+                     app.Form.CheckBox保留素材.Checked = True
+                     app.Form.ComboBox文件类型.SelectedIndex = 2
+                 End Sub)
+        For i As Integer = 1 To 9
+            app.Capture()
+        Next
+        SelectLast(3)
+        Assert.Equal(3, TifPages(Merged(app.OnUi(Function() app.Form.ButtonTIF))))
+    End Sub
+
+    Private Sub SelectLast(count As Integer)
         app.OnUi(Sub()
                      For Each item As ListViewItem In app.Form.ListView1.Items
-                         item.Selected = item.Index >= app.Form.ListView1.Items.Count - 2
+                         item.Selected = item.Index >= app.Form.ListView1.Items.Count - count
                      Next
                  End Sub)
-        Dim merged = Function(button As Button)
-                         Dim count As Integer = app.Messages.Count
-                         app.OnUi(Sub() button.PerformClick())
-                         AppFixture.WaitFor(Function() app.Messages.Count > count)
-                         Return app.Messages.Last().Replace("合并完成！文件位置：", "")
-                     End Function
-        Assert.Equal(2, Pages(merged(app.OnUi(Function() app.Form.ButtonPDF))))
-        Using tif As Image = Image.FromFile(merged(app.OnUi(Function() app.Form.ButtonTIF)))
-            Assert.Equal(2, tif.GetFrameCount(Imaging.FrameDimension.Page))
-        End Using
     End Sub
+
+    ''' <summary>Presses a merge button; the merged file's path from its message.</summary>
+    Private Function Merged(button As Button) As String
+        Dim count As Integer = app.Messages.Count
+        app.OnUi(Sub() button.PerformClick())
+        AppFixture.WaitFor(Function() app.Messages.Count > count)
+        Return app.Messages.Last().Replace("合并完成！文件位置：", "")
+    End Function
+
+    Private Shared Function TifPages(path As String) As Integer
+        Using tif As Image = Image.FromFile(path)
+            Return tif.GetFrameCount(Imaging.FrameDimension.Page)
+        End Using
+    End Function
 End Class
