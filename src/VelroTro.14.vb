@@ -276,7 +276,16 @@ Partial Public Class VelroTro
     End Sub
 
     ''' <summary>
-    ''' 重命名: the file on disk takes the edited text as its name; the item keeps the new path.
+    ''' Mono's ListView begins a label edit on a click of any button on a selected item; a right
+    ''' click only opens the menu, as on Windows.
+    ''' </summary>
+    Private Sub ListView1_BeforeLabelEdit(ByVal sender As Object, ByVal e As LabelEditEventArgs) Handles ListView1.BeforeLabelEdit
+        If Control.MouseButtons = MouseButtons.Right Then e.CancelEdit = True
+    End Sub
+
+    ''' <summary>
+    ''' 重命名 or a click on the selected item's label: the file takes the edited text as its name in
+    ''' its own folder; the item keeps the new path.
     ''' </summary>
     Private Sub ListView1_AfterLabelEdit(ByVal sender As Object, ByVal e As LabelEditEventArgs) Handles ListView1.AfterLabelEdit
         If e.Label Is Nothing Then Exit Sub
@@ -284,9 +293,9 @@ Partial Public Class VelroTro
         ' shows the name this sets, not the edited text; an empty or unchanged name changes nothing.
         Dim label As String = e.Label.Replace(vbCr, "").Replace(vbLf, "")
         e.CancelEdit = True
-        If label = "" OrElse label = oldFilenName Then Exit Sub
         Dim item As ListViewItem = ListView1.Items(e.Item)
-        Dim newPath As String = renameFolder & label
+        If label = "" OrElse label = item.Text Then Exit Sub
+        Dim newPath As String = Strings.Left(item.Name, item.Name.LastIndexOf("\") + 1) & label
         Try
             File.Move(item.Name, newPath)
             item.Name = newPath

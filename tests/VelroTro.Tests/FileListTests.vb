@@ -62,26 +62,48 @@ Public Class FileListTests
     End Sub
 
     <Fact>
-    Public Sub RenameByKeyboardGivesTheTypedNameAndAnEmptyNameNothing()
+    Public Sub RenameByClickOrMenuGivesTheTypedNameInItsFolderAndARightClickOrAnEmptyNameNothing()
         Dim path As String = app.CaptureSelected()
         Dim index As Integer = app.OnUi(Function() app.Form.ListView1.SelectedItems(0).Index)
-        ' 重命名, then the keys (xdotool's words) and Enter on the main window.
-        Dim keys = Sub(typed As String)
-                       app.OnUi(Sub() app.Form.重命名ToolStripMenuItem.PerformClick())
+        ' A click on the selected item's label, pressed and released as a person does (xdotool's words).
+        Dim click = Sub(button As Integer)
+                        Dim at As Point = app.OnUi(Function()
+                                                       app.Form.ListView1.Items(index).EnsureVisible()
+                                                       Dim label As Rectangle = app.Form.ListView1.Items(index).GetBounds(ItemBoundsPortion.Label)
+                                                       Return app.Form.ListView1.PointToScreen(New Point(label.X + label.Width \ 2, label.Y + label.Height \ 2))
+                                                   End Function)
+                        Process.Start("xdotool", $"mousemove {at.X} {at.Y} mousedown {button} sleep 0.15 mouseup {button}").WaitForExit()
+                        Threading.Thread.Sleep(1000)
+                    End Sub
+        Dim editing = Function() app.OnUi(Function() app.Form.ListView1.Controls.OfType(Of TextBox).Any(Function(box) box.Visible))
+        ' A right click opens the menu (Escape closes it) and begins no edit.
+        click(3)
+        Assert.False(editing())
+        Process.Start("xdotool", "key Escape").WaitForExit()
+        Threading.Thread.Sleep(500)
+        ' The edit begun, then the keys and Enter on the main window.
+        Dim keys = Sub(begin As Action, typed As String)
+                       begin()
                        For Each command As String In {"windowfocus " & app.OnUi(Function() app.Form.Handle.ToInt64()), typed, "key Return"}
                            Process.Start("xdotool", command).WaitForExit()
                        Next
                        Threading.Thread.Sleep(1500)
                    End Sub
-        keys("type renamed-page.jpg")
-        Dim renamed As String = AppFixture.Home & "\MyIMG\renamed-page.jpg"
+        keys(Sub() click(1), "type clicked-page.jpg")
+        Dim clicked As String = AppFixture.Home & "\MyIMG\clicked-page.jpg"
         Assert.False(File.Exists(path))
+        Assert.True(File.Exists(clicked))
+        Assert.Equal(clicked, app.OnUi(Function() app.Form.ListView1.Items(index).Name))
+        Dim menu = Sub() app.OnUi(Sub() app.Form.重命名ToolStripMenuItem.PerformClick())
+        keys(menu, "type renamed-page.jpg")
+        Dim renamed As String = AppFixture.Home & "\MyIMG\renamed-page.jpg"
+        Assert.False(File.Exists(clicked))
         Assert.True(File.Exists(renamed))
         Assert.Equal(renamed, app.OnUi(Function() app.Form.ListView1.Items(index).Name))
         Assert.Equal("renamed-page.jpg", app.OnUi(Function() app.Form.ListView1.Items(index).Text))
         ' The Enter key took no capture.
         Assert.Equal(index + 1, app.OnUi(Function() app.Form.ListView1.Items.Count))
-        keys("key BackSpace")
+        keys(menu, "key BackSpace")
         Assert.True(File.Exists(renamed))
         Assert.Equal("renamed-page.jpg", app.OnUi(Function() app.Form.ListView1.Items(index).Text))
     End Sub
