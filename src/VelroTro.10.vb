@@ -134,8 +134,10 @@ Partial Public Class VelroTro
                 ' The stride is 3 bytes per pixel with no padding. This constructor needs a stride
                 ' that is a multiple of 4, so the width must be a multiple of 4. bm reads its
                 ' pixels from xxptr, so that frame must stay valid until the DrawImage below.
+                If Not bm Is Nothing Then bm.Dispose()
                 bm = New Bitmap(ImgWidth, ImgHeight, 3 * ImgWidth, PixelFormat.Format24bppRgb, xxptr)
             ElseIf RoateCount = 1 Or RoateCount = 3 Then
+                If Not bm Is Nothing Then bm.Dispose()
                 bm = New Bitmap(ImgHeight, ImgWidth, 3 * ImgHeight, PixelFormat.Format24bppRgb, xxptr)
             End If
 
@@ -369,6 +371,7 @@ Partial Public Class VelroTro
                         Next
                         g.Dispose()
                     End Using
+                    myPen.Dispose()
                     ' The outline coordinates are already in panel space, so the overlay is drawn
                     ' at 0,0 without scaling.
                     gr_All.DrawImage(bm_缓存, 0, 0)
@@ -390,6 +393,8 @@ Partial Public Class VelroTro
             Dim myBrush As SolidBrush = New SolidBrush(Color.Red)
             Dim myPoint As PointF = New PointF(Panel11.Width / 2, Panel11.Height / 2)
             gr_All.DrawString(临时文字, myFont, myBrush, myPoint)
+            myFont.Dispose()
+            myBrush.Dispose()
         End If
 
 
@@ -401,10 +406,6 @@ Partial Public Class VelroTro
             ' &HCC0020 is SRCCOPY. The copy covers the form's Width and Height, not the panel's.
             BitBlt(hdcDest, 0, 0, Width, Height, hdcSrc, 0, 0, &HCC0020)
         Catch ex As Exception
-            SelectObject(hdcSrc, hOldObject)
-            DeleteObject(hBitmap)
-            grDest.ReleaseHdc(hdcDest)
-            grSrc.ReleaseHdc(hdcSrc)
         End Try
 
 

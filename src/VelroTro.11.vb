@@ -169,8 +169,7 @@ Partial Public Class VelroTro
                 strFileName = strSuffixNum
             End If
         ElseIf Config.命名方式 = 2 Then  '时间后缀命名(建议用于多次分批录入)
-            ' Names are unique only to the second; two captures in the same second get the same
-            ' name.
+            ' Two captures in the same second are told apart by 不重复名称.
             strFileName = Format(Now, "yyyyMMddHHmmss")
         ElseIf Config.命名方式 = 3 Then
             strFileName = BarCodeStr '条码图像命名
@@ -213,6 +212,7 @@ Partial Public Class VelroTro
             End If
             strFileName = 当前日期 + "\" + Format(Now, "yyyyMMddHHmmss")
         End If
+        strFileName = 不重复名称(strFileName)
 
         If Not newBmp Is Nothing Then
             newBmp.SetResolution(Config.XDPI, Config.YDPI)
@@ -345,8 +345,8 @@ Partial Public Class VelroTro
         Dim val As Integer = 5
         Dim row As Long, col As Long, Row1 As Long, Col1 As Long
         ' Holds one triple (stop, line, side 0 top, 1 left, 2 bottom, 3 right) per scanned line,
-        ' 2*(w+h) triples in all, so 6*(w+h) must not exceed 48001; 4000x3000 uses 42000 slots.
-        Dim arr(48000) As Integer
+        ' 2*(w+h) triples in all.
+        Dim arr(6 * (w + h)) As Integer
         Dim cnt As Integer = 0
         Dim red As Integer, green As Integer, blue As Integer, gray As Integer
         Dim num As Integer = 0
@@ -365,9 +365,9 @@ Partial Public Class VelroTro
                 blue = rgbValue(row * stride + col * 3)
                 green = rgbValue(row * stride + col * 3 + 1)
                 red = rgbValue(row * stride + col * 3 + 2)
-                ' Weighted gray: B=20, G=80, R=100 gives (60+480+100)/10 = 64, above the
+                ' Weighted gray: R=100, G=80, B=20 gives (300+480+20)/10 = 80, above the
                 ' threshold.
-                gray = (blue * 3 + green * 6 + red) / 10
+                gray = (red * 3 + green * 6 + blue) / 10
                 ' A column with no content records h-4, so rows 0 to h-5 are painted.
                 If row = h - 1 Then
                     arr(cnt) = row - val + 2
@@ -401,7 +401,7 @@ Partial Public Class VelroTro
                 blue = rgbValue(row * stride + col * 3)
                 green = rgbValue(row * stride + col * 3 + 1)
                 red = rgbValue(row * stride + col * 3 + 2)
-                gray = (blue * 3 + green * 6 + red) / 10
+                gray = (red * 3 + green * 6 + blue) / 10
                 If col = w - 1 Then
                     arr(cnt) = col - val + 2
                     cnt = cnt + 1
@@ -432,7 +432,7 @@ Partial Public Class VelroTro
                 blue = rgbValue(row * stride + col * 3)
                 green = rgbValue(row * stride + col * 3 + 1)
                 red = rgbValue(row * stride + col * 3 + 2)
-                gray = (blue * 3 + green * 6 + red) / 10
+                gray = (red * 3 + green * 6 + blue) / 10
                 If row = 0 Then
                     arr(cnt) = row + val - 2
                     cnt = cnt + 1
@@ -465,7 +465,7 @@ Partial Public Class VelroTro
                 blue = rgbValue(row * stride + col * 3)
                 green = rgbValue(row * stride + col * 3 + 1)
                 red = rgbValue(row * stride + col * 3 + 2)
-                gray = (blue * 3 + green * 6 + red) / 10
+                gray = (red * 3 + green * 6 + blue) / 10
                 If col = 0 Then
                     arr(cnt) = col + val - 2
                     cnt = cnt + 1

@@ -34,6 +34,23 @@ Partial Public Class VelroTro
         Return CStr(CInt(Val(Config.命名后缀))).PadLeft(TextBox后缀.Text.Length, "0"c)
     End Function
 
+    Dim 上次名称 As String
+    Dim 重名次数 As Integer
+
+    ''' <summary>
+    ''' The file name, with _1, _2 and so on while it repeats the name before it (two captures in
+    ''' one second, or the typed name of a continuous run), so that no capture overwrites another.
+    ''' </summary>
+    Private Function 不重复名称(ByVal name As String) As String
+        If name = 上次名称 Then
+            重名次数 += 1
+            Return name & "_" & 重名次数
+        End If
+        上次名称 = name
+        重名次数 = 0
+        Return name
+    End Function
+
     ''' <summary>
     ''' A 256-level grey palette for the 8-bit captures.
     ''' </summary>

@@ -28,7 +28,7 @@ Partial Public Class VelroTro
         For haha = 0 To z Step 1
             CAMAPI_CameraName(haha, buf, 2048)
             myName = ""
-            myName = System.Text.Encoding.GetEncoding("gb2312").GetString(buf)
+            myName = System.Text.Encoding.GetEncoding("gb2312").GetString(buf, 0, Array.IndexOf(buf, CByte(0)))
             ComboBox副摄像头.Items.Add(myName)
         Next
         ' iscomboboxchang2 stays False while the lists are filled; it returns to True only after
@@ -214,6 +214,9 @@ Partial Public Class VelroTro
                 Exit Sub
             End If
             Call CheckAndOpenSecCam()
+            ' A refused device, a failed open (which unchecked the box) or no resolution list shows
+            ' no picture.
+            If Not isOpenSecCam Then Exit Sub
             ' A zero in either saved coordinate puts Panel10 on top of Panel11.
             If Config.secCamLeft = 0 Or Config.secCamTop = 0 Then
                 Panel10.Top = Panel11.Top
@@ -587,6 +590,7 @@ Partial Public Class VelroTro
                 End If
             Else
                 isSteady2 = False
+                SteadyCount2 = 0
             End If
         End If
     End Sub
@@ -682,7 +686,7 @@ Partial Public Class VelroTro
         For j = 0 To z Step 1
             CAMAPI_CameraName(j, buf, 2048)
             myName = ""
-            myName = System.Text.Encoding.GetEncoding("gb2312").GetString(buf)
+            myName = System.Text.Encoding.GetEncoding("gb2312").GetString(buf, 0, Array.IndexOf(buf, CByte(0)))
             ComboBox主摄像头.Items.Add(myName)
         Next
         isComboboxchange1 = False

@@ -172,11 +172,11 @@ Partial Public Class VelroTro
         End If
         ' If the saved position would push the preview past Panel11, it is moved back so its far
         ' edge lines up with Panel11.
-        If (Config.secCamLeft + Panel10.Width) > Panel11.Width Then
+        If (Config.secCamLeft + Panel10.Width) > Panel11.Left + Panel11.Width Then
             Config.secCamLeft = (Panel11.Left + Panel11.Width) - Panel10.Width
             Panel10.Left = Config.secCamLeft
         End If
-        If (Config.secCamTop + Panel10.Height) > Panel11.Height Then
+        If (Config.secCamTop + Panel10.Height) > Panel11.Top + Panel11.Height Then
             Config.secCamTop = (Panel11.Top + Panel11.Height) - Panel10.Height
             Panel10.Top = Config.secCamTop
         End If
@@ -277,6 +277,9 @@ Partial Public Class VelroTro
         ' When no time is added, nowTimeStr is empty and nothing visible is drawn.
         g.DrawString(nowTimeStr, myFont2, mySolidBrush, loc2)
         g.Dispose()
+        myFont.Dispose()
+        myFont2.Dispose()
+        mySolidBrush.Dispose()
         tmpImg.Dispose()
         tmpImg = watermarkImg
         Return tmpImg
@@ -303,12 +306,14 @@ Partial Public Class VelroTro
     Public Function Delete_BackColor(ByVal path As String, ByVal tbmp As Bitmap) As Bitmap
         If Config.isDelBackCol Then
             ' The native routine takes the path as GB2312 bytes and changes the file itself. The
-            ' bitmap is then reloaded from the file. When isDelBackCol is off, tbmp is returned
-            ' unchanged.
+            ' bitmap is then copied from the file, as GDI+ needs the stream of a loaded picture
+            ' open. When isDelBackCol is off, tbmp is returned unchanged.
             Dim file As Byte() = System.Text.Encoding.GetEncoding("gb2312").GetBytes(path)
             DelBackColor(file)
             Dim fileStream As FileStream = New FileStream(path, FileMode.Open, FileAccess.Read)
-            tbmp = Image.FromStream(fileStream, False)
+            Using loaded As Image = Image.FromStream(fileStream, False)
+                tbmp = New Bitmap(loaded)
+            End Using
             fileStream.Flush()
             fileStream.Close()
         End If
@@ -404,6 +409,7 @@ Partial Public Class VelroTro
                 fileName = 当前日期 & "\" & Format(Now, "yyyyMMddHHmmss")
 
             End If
+            fileName = 不重复名称(fileName)
 
 
             If Not CAM1_img Is Nothing Then
@@ -470,11 +476,11 @@ Partial Public Class VelroTro
 
                 fullFileName = Me.TextBox文件目录.Text & "\" & fileName
 
-                ' Save failures for bmp, tif, png and gif are swallowed, but the thumbnail is
-                ' still added.
+                ' A failed save of a bmp, tif, png or gif is shown, and nothing is listed.
                 Try
                     CAM1_img.Save(fullFileName, System.Drawing.Imaging.ImageFormat.Bmp)
                 Catch ex As Exception
+                    MsgBox(ex.Message) : CAM1_img.Dispose() : Return
                 End Try
             ElseIf Me.ComboBox文件类型.SelectedIndex = 2 Then
                 fileName = fileName & ".tif"
@@ -482,6 +488,7 @@ Partial Public Class VelroTro
                 Try
                     CAM1_img.Save(fullFileName, System.Drawing.Imaging.ImageFormat.Tiff)
                 Catch ex As Exception
+                    MsgBox(ex.Message) : CAM1_img.Dispose() : Return
                 End Try
 
 
@@ -498,6 +505,7 @@ Partial Public Class VelroTro
                 Try
                     CAM1_img.Save(fullFileName, System.Drawing.Imaging.ImageFormat.Png)
                 Catch ex As Exception
+                    MsgBox(ex.Message) : CAM1_img.Dispose() : Return
                 End Try
             ElseIf Me.ComboBox文件类型.SelectedIndex = 5 Then
                 fileName = fileName & ".gif"
@@ -506,6 +514,7 @@ Partial Public Class VelroTro
                 Try
                     CAM1_img.Save(fullFileName, System.Drawing.Imaging.ImageFormat.Gif)
                 Catch ex As Exception
+                    MsgBox(ex.Message) : CAM1_img.Dispose() : Return
                 End Try
             End If
             If Me.CheckBoxQR.Checked Then
@@ -607,7 +616,6 @@ Partial Public Class VelroTro
             If Config.亮度值 < parmin_tmp Or Config.亮度值 > parmax_tmp Then
                 Config.亮度值 = 亮度默认值
             End If
-            Config.亮度值 = 亮度默认值
             CAM_ProSetA(0, Config.亮度值, 2)
             TrackBar亮度.Value = Config.亮度值
             Label亮度.Text = Config.亮度值
@@ -655,7 +663,7 @@ Partial Public Class VelroTro
                 CAM_CtlGetA(4, 曝光最小值, 曝光最大值, parstep_tmp, 曝光默认值, parValueB_tmp, parValueA_tmp)
                 TrackBar曝光.Minimum = 曝光最小值
                 TrackBar曝光.Maximum = 曝光最大值
-                Config.曝光值 = parmin_tmp + 2
+                Config.曝光值 = 曝光最小值 + 2
                 If Config.曝光值 < 曝光最小值 Or Config.曝光值 > 曝光最大值 Then
                     Config.曝光值 = 曝光默认值
                 End If
@@ -666,9 +674,6 @@ Partial Public Class VelroTro
             CheckBox自动曝光.Checked = False
 
         End If
-
-
-        CheckBox自动曝光.Checked = True
 
     End Sub
 

@@ -144,9 +144,11 @@ Partial Public Class VelroTro
             ' therefore handled like a missing key, and its default is written back.
             ch = LSet(ch, 256)
             If GetPrivateProfileString("SET", "ImgIndex", "", ch, ch.Length, sBuffer) Then
-                ' Only the text before the first space is kept, so values cannot contain spaces.
-                ' For example, a stored watermark of "My Mark" is read back as "My".
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                ' Only the text before the value's closing NUL or the first space is kept (the
+                ' buffer is reused, so a longer value read before may follow the NUL), so values
+                ' cannot contain spaces. For example, a stored watermark of "My Mark" is read back
+                ' as "My".
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.图像序号 = Val(iValue)
                 ' A negative image index is reset to 0. Val gives 0 for text that is not a number.
                 If Config.图像序号 < 0 Then Config.图像序号 = 0
@@ -156,7 +158,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "FileIndex", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.文件格式Index = Val(iValue)
                 ' A negative file-format index falls back to 1, the same as the combo's default.
                 ' Only negatives are corrected, so a stored index must stay below the combo's item
@@ -169,7 +171,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "ColorIndex", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.颜色格式Index = Val(iValue)
                 If Config.颜色格式Index < 0 Then Config.颜色格式Index = 0
                 ComboBox颜色格式.SelectedIndex = Config.颜色格式Index
@@ -179,7 +181,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "WaterString", "", ch, ch.Length, sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.水印内容 = iValue
                 ' The watermark text is never left empty. If the part before the first space is
                 ' empty, "WaterMark" is used.
@@ -191,7 +193,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "FontIndex", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.字体Index = Val(iValue)
                 If Config.字体Index < 0 Then Config.字体Index = 0
                 mWaterMark.字体Index = Config.字体Index
@@ -201,7 +203,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "FontSize", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.fontsize = Val(iValue)
                 ' A zero or negative font size becomes 20, which is not the 50 used when the key
                 ' is missing.
@@ -213,7 +215,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "WaterColor", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.水印颜色选择Index = Val(iValue)
                 If Config.水印颜色选择Index < 0 Then Config.水印颜色选择Index = 0
                 mWaterMark.colorIndex = Config.水印颜色选择Index
@@ -223,7 +225,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "OffSetX", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.水印偏移X = Val(iValue)
                 If Config.水印偏移X < 0 Then Config.水印偏移X = 0
                 mWaterMark.offsetX = Config.水印偏移X
@@ -233,7 +235,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "OffSetY", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.水印偏移Y = Val(iValue)
                 If Config.水印偏移Y < 0 Then Config.水印偏移Y = 0
                 mWaterMark.offsetY = Config.水印偏移Y
@@ -243,7 +245,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "IsAddTime", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 ' Any value containing "True" switches the timestamp on. Anything else, including
                 ' a malformed value, leaves it off.
                 If InStr(iValue, "True") > 0 Then Config.是否添加时间 = True Else Config.是否添加时间 = False
@@ -254,7 +256,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "secCamTop", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.secCamTop = Val(iValue)
                 If Config.secCamTop < 0 Then Config.secCamTop = 0
                 Panel10.Top = Config.secCamTop
@@ -264,7 +266,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "secCamLeft", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.secCamLeft = Val(iValue)
                 If Config.secCamLeft < 0 Then Config.secCamLeft = 0
                 Panel10.Left = Config.secCamLeft
@@ -275,7 +277,7 @@ Partial Public Class VelroTro
 
             ' Brightness, exposure, naming type and DPI are taken as read, with no range check.
             If GetPrivateProfileString("SET", "brightness", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.亮度值 = Val(iValue)
             Else
                 Config.亮度值 = 100
@@ -283,7 +285,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "exposure", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.曝光值 = Val(iValue)
             Else
                 Config.曝光值 = 100
@@ -291,7 +293,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "AutoExposure", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 If InStr(iValue, "True") > 0 Then Config.是否自动曝光 = True Else Config.是否自动曝光 = False
             Else
                 Config.是否自动曝光 = True
@@ -299,7 +301,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "NameType", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.命名方式 = Val(iValue)
             Else
                 Config.命名方式 = 1
@@ -307,7 +309,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "NameRule", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.命名规则 = iValue
                 ' An empty prefix cannot be stored, because an empty value reads as missing and
                 ' would be replaced by "IMG". The literal "NULL" therefore stands for "no prefix".
@@ -318,7 +320,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "NameSuffix", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.命名后缀 = iValue
                 ' An empty suffix falls back to "0001", the same as a missing key.
                 If Config.命名后缀 = "" Then Config.命名后缀 = "0001"
@@ -328,7 +330,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "iscorrect", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 If InStr(iValue, "True") > 0 Then
                     CheckBox自动纠偏.Checked = True
                     Config.是否纠偏 = True
@@ -345,7 +347,7 @@ Partial Public Class VelroTro
             CheckBox自动纠偏.Checked = Config.是否纠偏
 
             If GetPrivateProfileString("SET", "ismorecut", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 If InStr(iValue, "True") > 0 Then Config.是否多图裁剪 = True Else Config.是否多图裁剪 = False
             Else
                 Config.是否多图裁剪 = False
@@ -372,7 +374,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "ImgQuality", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.图像质量 = Val(iValue)
                 ' Quality must lie in 1–100 before it is assigned to the TrackBar. Out-of-range
                 ' values become 60, while a missing key gives 80.
@@ -386,7 +388,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "Alpa", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.alpa = Val(iValue)
                 ' Watermark alpha is a byte, 0–255. Out-of-range values become 128, half opacity,
                 ' while a missing key keeps 255.
@@ -398,7 +400,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "DelBackCol", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 ' Only the exact strings "True" and "False" change the flag. Any other text leaves
                 ' isDelBackCol at its current value.
                 If iValue = "True" Then Config.isDelBackCol = True
@@ -409,7 +411,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "ResolutionStr", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 ' The resolution string is kept as text in the "width*height" form of the "0*0"
                 ' default, and it is not parsed here.
                 Config.ResolutionStr = iValue
@@ -419,7 +421,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "RotateDir", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.RotateDir = Val(iValue)
                 ' RotateDir counts quarter turns, 0–3. Anything outside that range resets to no
                 ' rotation.
@@ -441,7 +443,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "isQrCheck", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.isQrCheck = Val(iValue)
                 ' On/off flags are stored as 0 or 1. Any other number updates Config but leaves
                 ' the checkbox as it was.
@@ -454,7 +456,7 @@ Partial Public Class VelroTro
 
 
             If GetPrivateProfileString("SET", "PrintType", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.PrintType = Val(iValue)
                 ' Only 2 (RadioButton缩放) and 3 (RadioButton1比1) are valid print types. Anything
                 ' else falls back to 3.
@@ -466,7 +468,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "isAddMark", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.isAddMark = Val(iValue)
                 If Config.isAddMark = 1 Then CheckBox打水印.Checked = True
                 If Config.isAddMark = 0 Then CheckBox打水印.Checked = False
@@ -476,7 +478,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "isCheckDir", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.isCheckDir = Val(iValue)
                 If Config.isCheckDir = 1 Then
                 End If
@@ -489,7 +491,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "PdfEncrypt", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.PdfEncrypt = Val(iValue)
                 If Config.PdfEncrypt = 1 Then CheckBoxPDF加密.Checked = True
                 If Config.PdfEncrypt = 0 Then CheckBoxPDF加密.Checked = False
@@ -499,7 +501,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "addSound", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.addSound = Val(iValue)
                 If Config.addSound = 1 Then CheckBoxSound.Checked = True
                 If Config.addSound = 0 Then CheckBoxSound.Checked = False
@@ -509,7 +511,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "XDPI", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.XDPI = Val(iValue)
             Else
                 ' The default resolution is 215 on both axes. XDPI and YDPI are stored separately,
@@ -519,7 +521,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "YDPI", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.YDPI = Val(iValue)
             Else
                 Config.YDPI = 215
@@ -527,7 +529,7 @@ Partial Public Class VelroTro
             End If
 
             If GetPrivateProfileString("SET", "blackToWhite", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.是否黑边补白 = Val(iValue)
                 ' Setting this checkbox does not enable it. Whether it is enabled depends only on
                 ' the skew-correction setting above.
@@ -540,7 +542,7 @@ Partial Public Class VelroTro
 
 
             If GetPrivateProfileString("SET", "quhui", "", ch, Len(ch), sBuffer) Then
-                iValue = Strings.Left(ch, InStr(ch, " ") - 1)
+                iValue = Strings.Left(ch, InStr(Replace(ch, vbNullChar, " "), " ") - 1)
                 Config.是否去灰 = Val(iValue)
                 If Config.是否去灰 = 1 Then CheckBox去灰.Checked = True
                 If Config.是否去灰 = 0 Then CheckBox去灰.Checked = False

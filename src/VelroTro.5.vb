@@ -167,12 +167,16 @@ Partial Public Class VelroTro
 
                 ' Overwrites the file that was just loaded.
                 doc.SaveToFile(path, FileFormat.PDF)
+                doc.Close()
             End If
         End If
     End Sub
+    ' The selected item that the next page of a print of the selection shows.
+    Dim printIndex As Integer
+
     ''' <summary>
     ''' Prints either the single file at printpath, once, when isCopytoprint is set, or each
-    ''' selected ListView item, whose Name holds the file path.
+    ''' selected ListView item, whose Name holds the file path, one a page.
     ''' </summary>
     Public Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         If isCopytoprint Then
@@ -265,7 +269,7 @@ Partial Public Class VelroTro
                 bmpImage.Dispose()
             End If
         ElseIf ListView1.SelectedItems.Count > 0 Then
-            For Each item As ListViewItem In ListView1.SelectedItems
+            For Each item As ListViewItem In {ListView1.SelectedItems(printIndex)}
                 ' The same fit, stretch and true-size rules as the single-file branch are applied
                 ' to each selected file.
                 Dim bm As New Bitmap(item.Name)
@@ -340,6 +344,9 @@ Partial Public Class VelroTro
                 End If
 
             Next
+            printIndex += 1
+            e.HasMorePages = printIndex < ListView1.SelectedItems.Count
+            If Not e.HasMorePages Then printIndex = 0
         End If
     End Sub
 
@@ -478,6 +485,7 @@ Partial Public Class VelroTro
                 End If
             End If
         End If
+        MyNewKey.Close()
 
         Return True
     End Function
@@ -618,6 +626,7 @@ Partial Public Class VelroTro
                 Dim Ep As New System.Drawing.Imaging.EncoderParameters(1)
                 Ep.Param(0) = New System.Drawing.Imaging.EncoderParameter(Drawing.Imaging.Encoder.Compression, CLng(System.Drawing.Imaging.EncoderValue.CompressionLZW))
                 pic1.Save(location, codec, Ep)
+                pic1.Dispose()
             ElseIf pathList.Count > 1 Then
                 Dim pic1 As Bitmap
                 Dim eps As New System.Drawing.Imaging.EncoderParameters(2)
@@ -633,11 +642,13 @@ Partial Public Class VelroTro
                     eps.Param(1) = New System.Drawing.Imaging.EncoderParameter(Drawing.Imaging.Encoder.SaveFlag, CLng(System.Drawing.Imaging.EncoderValue.FrameDimensionPage))
                     Dim pic2 As Bitmap = Bitmap.FromFile(pathList(i))
                     pic1.SaveAdd(pic2, eps)
+                    pic2.Dispose()
                 Next
                 ' The file stays incomplete until this Flush call, so nothing may return between
                 ' the loop and here.
                 eps.Param(0) = New System.Drawing.Imaging.EncoderParameter(Drawing.Imaging.Encoder.SaveFlag, CLng(System.Drawing.Imaging.EncoderValue.Flush))
                 pic1.SaveAdd(eps)
+                pic1.Dispose()
             End If
 
             Return True

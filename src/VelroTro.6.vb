@@ -328,10 +328,11 @@ Partial Public Class VelroTro
                     Dim FriendlyNameUTF As Byte() = New Byte(2048) {}
                     For i As Integer = 0 To count - 1
                         ' The buffer holds 2049 bytes (indices 0 to 2048), and 2048 is passed as
-                        ' its length. Names are decoded as GB2312.
+                        ' its length, so the last byte stays 0. Names are decoded as GB2312 up to
+                        ' their closing 0.
                         CAMAPI_CameraName(i, FriendlyNameUTF, 2048)
                         Dim tempStr As String = ""
-                        tempStr = System.Text.Encoding.GetEncoding("gb2312").GetString(FriendlyNameUTF)
+                        tempStr = System.Text.Encoding.GetEncoding("gb2312").GetString(FriendlyNameUTF, 0, Array.IndexOf(FriendlyNameUTF, CByte(0)))
                         ComboBox主摄像头.Items.Add(tempStr)
                         ComboBox副摄像头.Items.Add(tempStr)
                     Next
@@ -441,7 +442,7 @@ Partial Public Class VelroTro
                         Next
                         mySecCam.width = sImgWidth(index)
                         mySecCam.height = sImgHeight(index)
-                        OpenCamera2(mySecCam.id, myMainCam.videoMode, mySecCam.width, mySecCam.height)
+                        OpenCamera2(mySecCam.id, mySecCam.videoMode, mySecCam.width, mySecCam.height)
                         ComboBox副头分辨率.SelectedIndex = index
                         Exit Sub
                     End If

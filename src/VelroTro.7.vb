@@ -278,7 +278,7 @@ Partial Public Class VelroTro
         Try
             Dim intdex As Integer = OpenCamera(myMainCam.id, myMainCam.videoMode, myMainCam.width, myMainCam.height)
             ' OpenCamera returns 0 on success; any other result leaves isOpenMainCam unchanged,
-            ' and exceptions are swallowed.
+            ' and an exception is shown.
             If intdex <> 0 Then
                 isChangeMainCam = False
                 isChangePix = False
@@ -290,7 +290,7 @@ Partial Public Class VelroTro
                 SuitableSize()
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         Finally
 
         End Try
@@ -338,9 +338,9 @@ Partial Public Class VelroTro
                     Dim tempPath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\tempxx.jpg"
 
                     Dim PDFfileStream As New FileStream(listPaths(i), FileMode.Open, FileAccess.Read)
+                    ' GDI+ reads the picture from the stream while it draws, so the stream stays
+                    ' open until the picture is disposed.
                     Dim PDFPhoto As Bitmap = Bitmap.FromStream(PDFfileStream, False)
-                    PDFfileStream.Flush()
-                    PDFfileStream.Close()
 
                     Dim xbm As Bitmap
                     xbm = New System.Drawing.Bitmap(PDFPhoto.Width, PDFPhoto.Height)
@@ -363,6 +363,8 @@ Partial Public Class VelroTro
                     File.Delete(tempPath)
                     xbm.Dispose()
                     PDFPhoto.Dispose()
+                    PDFfileStream.Flush()
+                    PDFfileStream.Close()
 
                 Else
                     Dim ImgPath As Byte() = System.Text.Encoding.GetEncoding("gb2312").GetBytes(listPaths(i))
@@ -387,14 +389,16 @@ Partial Public Class VelroTro
     Private Sub 复制ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 复制ToolStripMenuItem.Click
         If ListView1.SelectedItems.Count < 1 Then Exit Sub
         Clipboard.SetDataObject(DBNull.Value)
+        Dim ValueArr As Array = Array.CreateInstance(Type.GetType("System.String"), ListView1.SelectedItems.Count)
         For Each item In ListView1.SelectedItems
             Dim myitem As ListViewItem = item
-            Dim ValueArr As Array = Array.CreateInstance(Type.GetType("System.String"), 1)
-            ValueArr.SetValue(myitem.Name, 0)
-            ' FileNameW carries a Unicode path so the file can be pasted in Explorer; True keeps
-            ' it on the clipboard after the program exits.
-            Clipboard.SetDataObject(New DataObject("FileNameW", ValueArr), True)
+            ValueArr.SetValue(myitem.Name, ListView1.SelectedItems.IndexOf(myitem))
         Next
+        ' FileNameW carries a Unicode path and FileDrop every path, so the files can be pasted in
+        ' Explorer; True keeps them on the clipboard after the program exits.
+        Dim data As New DataObject("FileNameW", ValueArr)
+        data.SetData(DataFormats.FileDrop, ValueArr)
+        Clipboard.SetDataObject(data, True)
     End Sub
 
     ''' <summary>
@@ -455,7 +459,9 @@ Partial Public Class VelroTro
         If Not ImgSrc Is Nothing Then
             ' Every frame is drawn straight onto Panel10, stretched to the panel size whatever its
             ' aspect ratio.
-            Panel10.CreateGraphics.DrawImage(ImgSrc, 0, 0, Panel10.Width, Panel10.Height)
+            Using g As Graphics = Panel10.CreateGraphics
+                g.DrawImage(ImgSrc, 0, 0, Panel10.Width, Panel10.Height)
+            End Using
             ImgSrc.Dispose()
             ImgSrc = Nothing
 
@@ -470,6 +476,7 @@ Partial Public Class VelroTro
             Dim mapbmp As New Bitmap(mySecCam.width, mySecCam.height, mySecCam.width, Imaging.PixelFormat.Format8bppIndexed, getptr(secBuf))
             mapbmp.Palette = GetPalette() '#对bitmap去调色板
             FB = mapbmp.Clone
+            mapbmp.Dispose()
         ElseIf ComboBox颜色格式.SelectedIndex = 2 Then
             toGray8Bit(secBuf, mySecCam.width, mySecCam.height)
             Dim thread As Integer = otsu(secBuf, mySecCam.width, mySecCam.height, 0, 0, mySecCam.width, mySecCam.height)
@@ -477,6 +484,7 @@ Partial Public Class VelroTro
             Dim mapbmp As New Bitmap(mySecCam.width, mySecCam.height, mySecCam.width, Imaging.PixelFormat.Format8bppIndexed, getptr(secBuf))
             mapbmp.Palette = GetPalette() '#对bitmap去调色板
             FB = mapbmp.Clone
+            mapbmp.Dispose()
         End If
 
 
@@ -513,6 +521,7 @@ Partial Public Class VelroTro
             If Dir(DStr, FileAttribute.Directory) = "" Then MkDir(DStr)
             filename = 当前日期 & "\" & Format(Now(), "yyyyMMddHHmmss")
         End If
+        filename = 不重复名称(filename)
         ' The 140 DPI applies to what multiPDFpPro receives; every saved format resets it to
         ' Config.XDPI and Config.YDPI.
         If FB Is Nothing = False Then FB.SetResolution(140, 140)

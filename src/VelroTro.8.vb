@@ -197,8 +197,7 @@ Partial Public Class VelroTro
                             prefix = suffix
                         End If
                     ElseIf Config.命名方式 = 2 Then '时间命名
-                        ' Timestamp names have one-second resolution, so two captures in the same
-                        ' second get the same name.
+                        ' Two captures in the same second are told apart by 不重复名称.
                         prefix = Format(Now, "yyyyMMddHHmmss")
                     ElseIf Config.命名方式 = 3 Then '条码命名
                         prefix = BarCodeStr
@@ -242,6 +241,7 @@ Partial Public Class VelroTro
                         prefix = 当前日期 + "\" + Format(Now, "yyyyMMddHHmmss")
 
                     End If
+                    prefix = 不重复名称(prefix)
 
 
                     If Not bm Is Nothing Then
@@ -289,7 +289,7 @@ Partial Public Class VelroTro
                         Try
                             bm.Save(imgFile, Imaging.ImageFormat.Bmp)
                         Catch ex As Exception
-
+                            MsgBox(ex.Message) : bm.Dispose() : bm2.Dispose() : Continue For
                         End Try
 
                     ElseIf ComboBox文件类型.SelectedIndex = 2 Then
@@ -298,7 +298,7 @@ Partial Public Class VelroTro
                         Try
                             bm.Save(imgFile, Imaging.ImageFormat.Tiff)
                         Catch ex As Exception
-
+                            MsgBox(ex.Message) : bm.Dispose() : bm2.Dispose() : Continue For
                         End Try
 
                     ElseIf ComboBox文件类型.SelectedIndex = 3 Then
@@ -314,7 +314,7 @@ Partial Public Class VelroTro
                         Try
                             bm.Save(imgFile, Imaging.ImageFormat.Png)
                         Catch ex As Exception
-
+                            MsgBox(ex.Message) : bm.Dispose() : bm2.Dispose() : Continue For
                         End Try
 
                     ElseIf ComboBox文件类型.SelectedIndex = 5 Then
@@ -323,7 +323,7 @@ Partial Public Class VelroTro
                         Try
                             bm.Save(imgFile, Imaging.ImageFormat.Gif)
                         Catch ex As Exception
-
+                            MsgBox(ex.Message) : bm.Dispose() : bm2.Dispose() : Continue For
                         End Try
 
                     End If
@@ -361,10 +361,10 @@ Partial Public Class VelroTro
                         isCopy = False
                     End If
                 Else
-                    ' In multi-crop merge mode only the first region joins the merge set.
+                    ' In multi-crop merge mode only the first region joins the merge set; the frame
+                    ' stays for the later regions and is disposed after the loop.
                     If n < 2 Then
                         合并拍照(bm)
-                        CAM1_img.Dispose()
                         bm.Dispose()
                     End If
                 End If
@@ -372,7 +372,9 @@ Partial Public Class VelroTro
                 bm.Dispose()
                 bm2.Dispose()
                 Call UpdateSuffix() '更新文件名
-
+            Else
+                bm.Dispose()
+                bm2.Dispose()
             End If
         Next
 
@@ -435,6 +437,7 @@ Partial Public Class VelroTro
                 End If
                 img.Palette = GetPalette()
                 CAM1_img = img.Clone
+                img.Dispose()
                 If Not GetBmp Is Nothing Then
                     GetBmp.Dispose()
                 End If
@@ -499,6 +502,7 @@ Partial Public Class VelroTro
                 img.Palette = GetPalette()
                 If Not img Is Nothing Then
                     CAM1_img = img.Clone
+                    img.Dispose()
                 End If
                 If Not GetBmp Is Nothing Then
                     GetBmp.Dispose()
@@ -649,7 +653,7 @@ Partial Public Class VelroTro
             Try
                 File.Delete(lvi.Name)
             Catch ex As Exception
-
+                MsgBox(ex.Message)
             End Try
 
 

@@ -206,6 +206,7 @@ Partial Public Class VelroTro
             ' above.
             fileNamePre = 当前日期 & "\" & Format(Now, "yyyyMMddHHmmss")  '先手动设置文件名号，然后再加上序号
         End If
+        fileNamePre = 不重复名称(fileNamePre)
 
         If Not tmpPage Is Nothing Then
             ' The resolution is set before multiPDFpPro receives the page.

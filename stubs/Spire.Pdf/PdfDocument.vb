@@ -41,6 +41,10 @@ Public Class PdfDocument
             End Using
         End Using
     End Sub
+
+    Public Sub Close()
+        source = Nothing
+    End Sub
 End Class
 
 Namespace Security

@@ -138,16 +138,18 @@ Public Class AppFixture
 
     ''' <summary>
     ''' Opens the secondary camera (device 1 at 640*480, as CheckAndOpenSecCam chooses) the way the
-    ''' program does: 打开视频, whose device check refuses, then what follows a passed check.
+    ''' program does: 打开视频, whose device check refuses (no picture is shown), then what follows a
+    ''' passed check, and the box's handler again with the camera open.
     ''' </summary>
     Public Sub OpenSecondBehindCheck()
         If CBool(Field("isOpenSecCam")) Then Exit Sub
         OnUi(Sub() Form.CheckBox打开副摄像头.Checked = True)
+        Assert.False(OnUi(Function() Form.Panel10.Visible), "a refused device shows no picture")
         Dim cam As Object = Field("mySecCam")
         Assert.Equal(0, [Call]("OpenCamera2", cam.id, cam.videoMode, cam.width, cam.height))
         SetField("isOpenSecCam", True)
+        [Call]("CheckBox打开副摄像头_CheckedChanged", Form.CheckBox打开副摄像头, EventArgs.Empty)
         SetField("iscomboboxchang2", True)
-        [Call]("副头尺寸大小初始化")
         WaitFor(Function() Field("bufo2") <> IntPtr.Zero)
     End Sub
 
@@ -178,7 +180,7 @@ Public Class AppFixture
         Dim path As String = Capture()
         OnUi(Sub()
                  For Each item As ListViewItem In Form.ListView1.Items
-                     item.Selected = item.Name = path
+                     item.Selected = item.Index = Form.ListView1.Items.Count - 1
                  Next
              End Sub)
         Return path

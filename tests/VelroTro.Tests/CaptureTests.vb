@@ -107,13 +107,43 @@ Public Class CaptureTests
     End Sub
 
     <Fact>
+    Public Sub ASaveThatFailsIsShownAndListsNoFileOnEitherPath()
+        Dim folder As String = app.OnUi(Function() app.Form.TextBox文件目录.Text)
+        app.OnUi(Sub()
+                     app.Form.ComboBox文件类型.SelectedIndex = 0
+                     app.Form.TextBox文件目录.Text = "/nonexistent/folder"
+                 End Sub)
+        Try
+            For Each deskew As Boolean In {False, True}
+                app.OnUi(Sub() app.Form.CheckBox自动纠偏.Checked = deskew)
+                app.NextFrames(2)
+                Dim listed As Integer = app.OnUi(Function() app.Form.ListView1.Items.Count)
+                Dim shown As Integer = app.Messages.Count
+                app.OnUi(Sub() app.Form.Button主头拍照.PerformClick())
+                AppFixture.WaitFor(Function() app.Messages.Count > shown)
+                Assert.Equal(listed, app.OnUi(Function() app.Form.ListView1.Items.Count))
+            Next
+        Finally
+            app.OnUi(Sub()
+                         app.Form.CheckBox自动纠偏.Checked = False
+                         app.Form.TextBox文件目录.Text = folder
+                     End Sub)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub NamingModesNameTheFiles()
         Dim today As String = Format(Now, "yyyy-MM-dd")
         app.OnUi(Sub() app.Form.RadioButton2.Checked = True)
-        Assert.Matches("\\MyIMG\\20\d{12}\.jpg$", app.Capture())
+        ' Two captures at the start of one second keep two files.
+        AppFixture.WaitFor(Function() Now.Millisecond < 100)
+        Dim first As String = app.Capture(), second As String = app.Capture()
+        Assert.Matches("\\MyIMG\\20\d{12}\.jpg$", first)
+        Assert.NotEqual(first, second)
+        Assert.True(File.Exists(first) AndAlso File.Exists(second))
         ' No barcode on the page: the time.
         app.OnUi(Sub() app.Form.RadioButton3.Checked = True)
-        Assert.Matches("\\MyIMG\\20\d{12}\.jpg$", app.Capture())
+        Assert.Matches("\\MyIMG\\20\d{12}(_\d)?\.jpg$", app.Capture())
         app.Answers.Enqueue("contract-7")
         app.OnUi(Sub() app.Form.RadioButton4.Checked = True)
         Assert.EndsWith("\MyIMG\contract-7.jpg", app.Capture())

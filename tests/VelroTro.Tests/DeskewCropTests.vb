@@ -11,6 +11,7 @@ Public Class DeskewCropTests
                      app.Form.CheckBox自动纠偏.Checked = False
                      app.Form.CheckBox黑边补白.Checked = False
                      app.Form.RadioButton单图.Checked = True
+                     app.Form.CheckBox图像合并.Checked = False
                  End Sub)
     End Sub
 
@@ -85,6 +86,13 @@ Public Class DeskewCropTests
         Assert.InRange(sizes(0).Height, 590, 610)
         Assert.InRange(sizes(1).Width, 440, 460)
         Assert.InRange(sizes(1).Height, 590, 610)
+        ' In merge mode the first page joins the merge set and the second is passed over.
+        app.OnUi(Sub() app.Form.CheckBox图像合并.Checked = True)
+        app.OnUi(Sub() app.Form.Button主头拍照.PerformClick())
+        AppFixture.WaitFor(Function() app.OnUi(Function() Global.VelroTro.My.MyProject.Forms.ImagesJoin.Label1.Text) = "1")
+        ' The capture ran to its end, where the outlines are cleared (Mono's BeginInvoke keeps an
+        ' exception to itself).
+        Assert.All(CType(app.Field("pVal"), Integer()), Sub(v) Assert.Equal(0, v))
     End Sub
 
     <Fact>

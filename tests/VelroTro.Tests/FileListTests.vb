@@ -54,11 +54,17 @@ Public Class FileListTests
     End Sub
 
     <Fact>
-    Public Sub CopyPutsTheFileOnTheClipboard()
-        Dim path As String = app.CaptureSelected()
-        app.OnUi(Sub() app.Form.复制ToolStripMenuItem.PerformClick())
-        Dim names As String() = app.OnUi(Function() CType(Clipboard.GetDataObject().GetData("FileNameW"), String()))
-        Assert.Equal({path}, names)
+    Public Sub CopyPutsTheSelectedFilesOnTheClipboard()
+        Dim first As String = app.Capture()
+        Dim second As String = app.Capture()
+        app.OnUi(Sub()
+                     For Each item As ListViewItem In app.Form.ListView1.Items
+                         item.Selected = item.Index >= app.Form.ListView1.Items.Count - 2
+                     Next
+                     app.Form.复制ToolStripMenuItem.PerformClick()
+                 End Sub)
+        Dim names As String() = app.OnUi(Function() CType(Clipboard.GetDataObject().GetData(DataFormats.FileDrop), String()))
+        Assert.Equal({first, second}, names)
     End Sub
 
     <Fact>

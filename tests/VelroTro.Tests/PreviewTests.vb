@@ -121,6 +121,26 @@ Public Class PreviewTests
     End Sub
 
     <Fact>
+    Public Sub SavedBrightnessAndManualExposureAreSetOnOpen()
+        Dim suffix As String = app.OnUi(Function() app.Form.TextBox后缀.Text)
+        app.WithSettings(Function(ini) ini.Replace("brightness=100", "brightness=10").Replace("exposure=100", "exposure=-4").Replace("AutoExposure=True", "AutoExposure=False"),
+                         Sub()
+                             app.Call("Get_Set_Ctr")
+                             Assert.Equal(10, app.OnUi(Function() app.Form.TrackBar亮度.Value))
+                             Assert.False(app.OnUi(Function() app.Form.CheckBox自动曝光.Checked))
+                             Assert.Equal(-4, app.OnUi(Function() app.Form.TrackBar曝光.Value))
+                         End Sub)
+        app.Call("Get_Set_Ctr")
+        Assert.True(app.OnUi(Function() app.Form.CheckBox自动曝光.Checked))
+        app.OnUi(Sub()
+                     app.Form.TextBox后缀.Text = suffix
+                     app.Form.TabControl1.SelectedTab = app.Form.TabPage2
+                     app.Form.Button默认.PerformClick()
+                     app.Form.TabControl1.SelectedTab = app.Form.TabPage1
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FullScreenShowsThePictureAloneAndItsBarHidesWhenTheMouseRests()
         Dim windowed As Rectangle = app.OnUi(Function() app.Form.Panel11.Bounds)
         app.OnUi(Sub() app.Form.ToolStripButton全屏.PerformClick())

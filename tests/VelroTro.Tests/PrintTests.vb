@@ -61,10 +61,14 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub PrintMenuPrintsTheSelectedFile()
+    Public Sub PrintMenuPrintsEachSelectedFileOnItsOwnPage()
         app.CaptureSelected()
+        app.Capture()
+        app.OnUi(Sub() app.Form.ListView1.Items(app.Form.ListView1.Items.Count - 1).Selected = True)
         Dim size As SizeF = Printed(Sub() app.Form.BeginInvoke(New Action(Sub() app.Form.ToolStripMenuItem1.PerformClick())))
         Assert.InRange(size.Width, 0.5, 0.58)
+        Dim info As Process = Process.Start(New ProcessStartInfo("pdfinfo", """" & printout & """") With {.RedirectStandardOutput = True, .UseShellExecute = False})
+        Assert.Matches("(?m)^Pages:\s+2$", info.StandardOutput.ReadToEnd())
     End Sub
 
     <Fact>

@@ -13,6 +13,7 @@ Public Class SecondaryTests
                      app.Form.CheckBox上下合并.Checked = False
                      app.Form.CheckBox左右合并.Checked = False
                      app.Form.TabControl1.SelectedTab = app.Form.TabPage1
+                     app.Form.CheckBox打开副摄像头.Checked = False
                  End Sub)
     End Sub
 

@@ -11,8 +11,12 @@ Public Class ShootingTests
     End Function
 
     <Fact>
-    Public Sub TimedRunOfThreeShotsWritesThreeFiles()
+    Public Sub TimedRunOfThreeShotsWritesThreeFilesUnderTheTypedNameNumbered()
         Dim before As Integer = Listed()
+        app.OnUi(Sub()
+                     app.Form.RadioButton4.Checked = True
+                     Global.VelroTro.My.MyProject.Forms.InputFileName.FileNameStr = "timed"
+                 End Sub)
         app.OnUi(Sub() app.Form.Button定时连拍.PerformClick())
         Dim timing = app.OnUi(Function() Global.VelroTro.My.MyProject.Forms.TimingShot)
         app.OnUi(Sub()
@@ -26,6 +30,9 @@ Public Class ShootingTests
         Assert.Equal("3", app.OnUi(Function() timing.Label4.Text))
         Assert.False(app.OnUi(Function() app.Form.Timer连拍.Enabled))
         app.OnUi(Sub() timing.Close())
+        Dim names = app.OnUi(Function() app.Form.ListView1.Items.Cast(Of ListViewItem).Skip(before).Select(Function(i) i.Name).ToList())
+        Assert.Equal({"timed.png", "timed_1.png", "timed_2.png"}, names.Select(Function(n) n.Substring(n.LastIndexOf("\") + 1)))
+        Assert.All(names, Sub(n) Assert.True(File.Exists(n)))
     End Sub
 
     <Fact>

@@ -13,7 +13,7 @@ Public Class StartTests
         Next
         Assert.True(Directory.Exists(AppFixture.Home & "\MyIMG"))
         Assert.Equal(AppFixture.Home & "\MyIMG", app.OnUi(Function() app.Form.TextBox文件目录.Text))
-        Assert.Equal({"Document Camera (stand-in)", "Second Camera (stand-in)"}, app.StartCameras.Select(Function(n) n.Split(ChrW(0))(0)).ToArray())
+        Assert.Equal({"Document Camera (stand-in)", "Second Camera (stand-in)"}, app.StartCameras.ToArray())
         Assert.Equal({"请使用本公司的设备!"}, app.StartMessages.ToArray())
         Assert.False(app.StartOpened)
     End Sub
