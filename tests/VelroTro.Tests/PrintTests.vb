@@ -67,8 +67,11 @@ Public Class PrintTests
         app.OnUi(Sub() app.Form.ListView1.Items(app.Form.ListView1.Items.Count - 1).Selected = True)
         Dim size As SizeF = Printed(Sub() app.Form.BeginInvoke(New Action(Sub() app.Form.ToolStripMenuItem1.PerformClick())))
         Assert.InRange(size.Width, 0.5, 0.58)
-        Dim info As Process = Process.Start(New ProcessStartInfo("pdfinfo", """" & printout & """") With {.RedirectStandardOutput = True, .UseShellExecute = False})
-        Assert.Matches("(?m)^Pages:\s+2$", info.StandardOutput.ReadToEnd())
+        ' A page each, once the printer has written them all.
+        AppFixture.WaitFor(Function()
+                               Dim info As Process = Process.Start(New ProcessStartInfo("pdfinfo", """" & printout & """") With {.RedirectStandardOutput = True, .UseShellExecute = False})
+                               Return Text.RegularExpressions.Regex.IsMatch(info.StandardOutput.ReadToEnd(), "(?m)^Pages:\s+2$")
+                           End Function, 10)
     End Sub
 
     <Fact>

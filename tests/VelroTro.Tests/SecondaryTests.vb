@@ -24,9 +24,13 @@ Public Class SecondaryTests
 
     <Fact>
     Public Sub SecondaryPictureShowsInPanel10()
-        Dim shot As Bitmap = app.OnScreen(Function() app.Form.Panel10)
         Assert.True(app.OnUi(Function() app.Form.Panel10.Visible))
-        Assert.True(SecondDesk(shot.GetPixel(3, 3)), "desk")
+        ' The desk once the first frames are drawn.
+        Dim shot As Bitmap = Nothing
+        AppFixture.WaitFor(Function()
+                               shot = app.OnScreen(Function() app.Form.Panel10)
+                               Return SecondDesk(shot.GetPixel(3, 3))
+                           End Function)
         Dim bright As Integer = 0
         For y = shot.Height \ 3 To shot.Height * 2 \ 3 - 1
             For x = shot.Width \ 3 To shot.Width * 2 \ 3 - 1
