@@ -389,11 +389,7 @@ Partial Public Class VelroTro
     Private Sub 复制ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 复制ToolStripMenuItem.Click
         If ListView1.SelectedItems.Count < 1 Then Exit Sub
         Clipboard.SetDataObject(DBNull.Value)
-        Dim ValueArr As Array = Array.CreateInstance(Type.GetType("System.String"), ListView1.SelectedItems.Count)
-        For Each item In ListView1.SelectedItems
-            Dim myitem As ListViewItem = item
-            ValueArr.SetValue(myitem.Name, ListView1.SelectedItems.IndexOf(myitem))
-        Next
+        Dim ValueArr As String() = 选中文件().ToArray()
         ' FileNameW carries a Unicode path and FileDrop every path, so the files can be pasted in
         ' Explorer; True keeps them on the clipboard after the program exits.
         Dim data As New DataObject("FileNameW", ValueArr)
