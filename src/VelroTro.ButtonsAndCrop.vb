@@ -232,7 +232,7 @@ Partial Public Class VelroTro
     Private Sub Button连拍_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button连拍.Click
         If Not isOpenMainCam Then Exit Sub
         isWiseShoot = True
-        control_disaenable()
+        control_disable()
         WiseShoot.Show()
     End Sub
 

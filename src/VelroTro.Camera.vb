@@ -30,7 +30,7 @@ Partial Public Class VelroTro
         Else
             insertBuf = New Byte(size) {}
         End If
-        bufo = IntPtr.Zero
+        mainFramePtr = IntPtr.Zero
         goflag = True
         mainFrameCallback = AddressOf 主头帧到达
         Dim result As Integer = OpenDeviceA(id, videoMode, width, height, mainFrameCallback)
@@ -48,7 +48,7 @@ Partial Public Class VelroTro
             secFrameBufSize = size
         End If
         secBuf = New Byte(size) {}
-        bufo2 = IntPtr.Zero
+        secFramePtr = IntPtr.Zero
         goflag2 = True
         secFrameCallback = AddressOf 副头帧到达
         Return OpenDeviceB(id, videoMode, width, height, secFrameCallback)
@@ -62,7 +62,7 @@ Partial Public Class VelroTro
         If Not goflag OrElse ww <> ImgWidth OrElse hh <> ImgHeight OrElse Not IsHandleCreated Then Return
         goflag = False
         ImageRotate(ptr, mainFrameBuf, ww, hh, 翻转角度)
-        bufo = mainFrameBuf
+        mainFramePtr = mainFrameBuf
         Try
             BeginInvoke(New EventHandler(AddressOf 主头数据处理))
         Catch ex As Exception
@@ -74,7 +74,7 @@ Partial Public Class VelroTro
         If Not goflag2 OrElse ww * hh * 3 > secFrameBufSize OrElse Not IsHandleCreated Then Return
         goflag2 = False
         ImageRotate(ptr, secFrameBuf, ww, hh, 0)
-        bufo2 = secFrameBuf
+        secFramePtr = secFrameBuf
         Try
             BeginInvoke(New EventHandler(AddressOf 副头数据处理))
         Catch ex As Exception
@@ -144,7 +144,7 @@ Partial Public Class VelroTro
     End Sub
 
     Private Sub RotateImage()
-        RoatL()
+        RotateRight()
     End Sub
 
     Private Sub Button主图像设置_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button主图像设置.Click

@@ -636,7 +636,7 @@ Partial Public Class VelroTro
 
 #Region "右键菜单相关"
 
-    Private Sub 删除ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 删除ToolStripMenuItem.Click
+    Private Sub 删除ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 删除ToolStripMenuItem.Click
         If ListView1.SelectedItems.Count < 1 Then
             Exit Sub
         End If

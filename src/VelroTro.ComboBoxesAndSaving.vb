@@ -93,7 +93,7 @@ Partial Public Class VelroTro
         getConfigParameter()
     End Sub
 
-    Public Sub control_disaenable()
+    Public Sub control_disable()
         Me.ComboBox主摄像头.Enabled = False
         Me.ComboBox主头分辨率.Enabled = False
         Me.ComboBox文件类型.Enabled = False
@@ -802,7 +802,7 @@ Partial Public Class VelroTro
         Return rvalue
     End Function
 
-    Public Function getCodecForstring() As ImageCodecInfo
+    Public Function GetTiffCodec() As ImageCodecInfo
 
         Dim codecs() As ImageCodecInfo
         codecs = ImageCodecInfo.GetImageEncoders()

@@ -78,7 +78,7 @@ Partial Public Class VelroTro
     Public 曝光最小值, 曝光最大值 As Integer
     Dim 曝光默认值 As Integer
     Dim CMP_SRC(), CMP_BUF(), secBuf() As Byte
-    Dim bufo2 As IntPtr
+    Dim secFramePtr As IntPtr
     Dim last_w, last_h As Integer
     ''' <summary>
     ''' The turn, in degrees, that makes the page of getCutParameter upright.

@@ -3,7 +3,7 @@ Option Explicit On
 Imports System.Drawing.Imaging
 Partial Public Class VelroTro
 	Inherits System.Windows.Forms.Form
-    Dim bufo As IntPtr
+    Dim mainFramePtr As IntPtr
     Dim goflag As Boolean
     Dim takePhotoCount As Integer
 
@@ -423,7 +423,7 @@ Partial Public Class VelroTro
     ''' The size argument is not read by 主头处理, so 0 is passed.
     ''' </summary>
     Public Sub 主头数据处理(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        主头处理(bufo, 0)
+        主头处理(mainFramePtr, 0)
     End Sub
     ''' <summary>
     ''' Maps a panel point back to an image pixel, clamped to 0..width-1 and 0..height-1. At 50

@@ -367,7 +367,7 @@ Partial Public Class VelroTro
         End If
         mIndex = ListView1.SelectedItems.Item(0).Index
         For Each item As ListViewItem In ListView1.SelectedItems
-            oldFilenName = item.Text
+            oldFileName = item.Text
 
             Dim tempItemName As String = item.Name   'item.Name就是文件的全路径
             Dim index As Integer = tempItemName.LastIndexOf("\")      '用来截取文件道目录路径
@@ -379,7 +379,7 @@ Partial Public Class VelroTro
         ListView1.SelectedItems.Item(0).BeginEdit()
     End Sub
 
-    Private oldFilenName As String
+    Private oldFileName As String
     Private mIndex As Integer
 
     Private renameFolder As String

@@ -517,7 +517,7 @@ Partial Public Class VelroTro
     End Sub
 
 
-    Private Sub RoatL()
+    Private Sub RotateRight()
         Dim API_Width As Integer = 0
         Dim API_Height As Integer = 0
         RoateCount += 1
@@ -554,11 +554,11 @@ Partial Public Class VelroTro
 
     End Sub
 
-    Private Sub RoatR()
+    Private Sub RotateLeft()
         Dim API_Width As Integer = 0
         Dim API_Height As Integer = 0
 
-        ' This steps the other way from RoatL and wraps from 0 back to 3.
+        ' This steps the other way from RotateRight and wraps from 0 back to 3.
         RoateCount = RoateCount - 1
         If RoateCount < 0 Then RoateCount = 3
         If RoateCount = 0 Then
@@ -617,7 +617,7 @@ Partial Public Class VelroTro
     ''' </summary>
     Public Function SaveMultipage(ByVal pathList As List(Of String), ByVal location As String) As Boolean
         Try
-            Dim codec As System.Drawing.Imaging.ImageCodecInfo = getCodecForstring()
+            Dim codec As System.Drawing.Imaging.ImageCodecInfo = GetTiffCodec()
             Dim error_flag As Integer = 0
             ' A single path is saved as a plain LZW-compressed image without the multi-frame
             ' flags.

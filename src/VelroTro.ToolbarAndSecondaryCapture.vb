@@ -74,19 +74,19 @@ Partial Public Class VelroTro
     End Sub
 
     Private Sub ToolStripButton右旋_Click(sender As Object, e As EventArgs) Handles ToolStripButton右旋.Click
-        If isOpenMainCam = True Then RoatL()
+        If isOpenMainCam = True Then RotateRight()
     End Sub
 
     Private Sub ToolStripButton右旋1_Click(sender As Object, e As EventArgs) Handles ToolStripButton右旋1.Click
-        If isOpenMainCam = True Then RoatL()
+        If isOpenMainCam = True Then RotateRight()
     End Sub
 
     Private Sub ToolStripButton左旋_Click(sender As Object, e As EventArgs) Handles ToolStripButton左旋.Click
-        If isOpenMainCam = True Then RoatR()
+        If isOpenMainCam = True Then RotateLeft()
     End Sub
 
     Private Sub ToolStripButton左旋1_Click(sender As Object, e As EventArgs) Handles ToolStripButton左旋1.Click
-        If isOpenMainCam = True Then RoatR()
+        If isOpenMainCam = True Then RotateLeft()
     End Sub
 
     Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
@@ -382,7 +382,7 @@ Partial Public Class VelroTro
                 File.Delete(listPaths(i))
             Next
         End If
-        If CheckBox保留素材.Checked = False Then 删除ToolStripMenuItem1_Click(Nothing, Nothing)
+        If CheckBox保留素材.Checked = False Then 删除ToolStripMenuItem_Click(Nothing, Nothing)
         MsgBox("合并完成！文件位置：" & savePdfPath)
     End Sub
 
@@ -586,7 +586,7 @@ Partial Public Class VelroTro
 
     '第二摄像头显示图像
     Public Sub 副头数据处理(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        副头处理(bufo2, 0)
+        副头处理(secFramePtr, 0)
     End Sub
 
 End Class

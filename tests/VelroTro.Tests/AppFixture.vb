@@ -121,7 +121,7 @@ Public Class AppFixture
         [Call]("打开主摄像头", Nothing, EventArgs.Empty)
         [Call]("Get_Set_Ctr")
         SetField("isComboboxchange1", True)
-        WaitFor(Function() Field("bufo") <> IntPtr.Zero AndAlso CBool(Field("goflag")))
+        WaitFor(Function() Field("mainFramePtr") <> IntPtr.Zero AndAlso CBool(Field("goflag")))
     End Sub
 
     ''' <summary>
@@ -150,7 +150,7 @@ Public Class AppFixture
         SetField("isOpenSecCam", True)
         [Call]("CheckBox打开副摄像头_CheckedChanged", Form.CheckBox打开副摄像头, EventArgs.Empty)
         SetField("iscomboboxchang2", True)
-        WaitFor(Function() Field("bufo2") <> IntPtr.Zero)
+        WaitFor(Function() Field("secFramePtr") <> IntPtr.Zero)
     End Sub
 
     ''' <summary>
