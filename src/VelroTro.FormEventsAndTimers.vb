@@ -171,53 +171,53 @@ Partial Public Class VelroTro
     End Sub
     Public Sub setConfigParameter()
         ' The INI file lives in the user's Documents folder.
-        Dim sCameraFile As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\RalretraOFFICESET.ini"
-        WritePrivateProfileString("SET", "ImgIndex", Config.图像序号, sCameraFile)
-        WritePrivateProfileString("SET", "FileIndex", Config.文件格式Index, sCameraFile)
-        WritePrivateProfileString("SET", "ColorIndex", Config.颜色格式Index, sCameraFile)
-        WritePrivateProfileString("SET", "WaterString", Config.水印内容, sCameraFile)
-        WritePrivateProfileString("SET", "FontIndex", Config.字体Index, sCameraFile)
-        WritePrivateProfileString("SET", "WaterColor", Config.水印颜色选择Index, sCameraFile)
-        WritePrivateProfileString("SET", "OffSetX", Config.水印偏移X, sCameraFile)
-        WritePrivateProfileString("SET", "OffSetY", Config.水印偏移Y, sCameraFile)
-        WritePrivateProfileString("SET", "FontSize", Config.fontsize, sCameraFile)
-        WritePrivateProfileString("SET", "Alpa", Config.alpa, sCameraFile)
-        WritePrivateProfileString("SET", "ResolutionStr", Config.ResolutionStr, sCameraFile)
+        Dim iniPath As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\RalretraOFFICESET.ini"
+        WritePrivateProfileString("SET", "ImgIndex", Config.图像序号, iniPath)
+        WritePrivateProfileString("SET", "FileIndex", Config.文件格式Index, iniPath)
+        WritePrivateProfileString("SET", "ColorIndex", Config.颜色格式Index, iniPath)
+        WritePrivateProfileString("SET", "WaterString", Config.水印内容, iniPath)
+        WritePrivateProfileString("SET", "FontIndex", Config.字体Index, iniPath)
+        WritePrivateProfileString("SET", "WaterColor", Config.水印颜色选择Index, iniPath)
+        WritePrivateProfileString("SET", "OffSetX", Config.水印偏移X, iniPath)
+        WritePrivateProfileString("SET", "OffSetY", Config.水印偏移Y, iniPath)
+        WritePrivateProfileString("SET", "FontSize", Config.fontsize, iniPath)
+        WritePrivateProfileString("SET", "Alpa", Config.alpa, iniPath)
+        WritePrivateProfileString("SET", "ResolutionStr", Config.ResolutionStr, iniPath)
         ' Rotation is stored from the live RoateCount, so the saved value matches what is on
         ' screen.
         Config.RotateDir = RoateCount
-        WritePrivateProfileString("SET", "RotateDir", Config.RotateDir, sCameraFile)
-        WritePrivateProfileString("SET", "isQrCheck", Config.isQrCheck, sCameraFile)
-        WritePrivateProfileString("SET", "PrintType", Config.PrintType, sCameraFile)
-        WritePrivateProfileString("SET", "isAddMark", Config.isAddMark, sCameraFile)
-        WritePrivateProfileString("SET", "isCheckDir", Config.isCheckDir, sCameraFile)
-        WritePrivateProfileString("SET", "PdfEncrypt", Config.PdfEncrypt, sCameraFile)
-        WritePrivateProfileString("SET", "addSound", Config.addSound, sCameraFile)
-        WritePrivateProfileString("SET", "IsAddTime", Config.是否添加时间, sCameraFile)
-        WritePrivateProfileString("SET", "secCamTop", Config.secCamTop, sCameraFile)
-        WritePrivateProfileString("SET", "secCamLeft", Config.secCamLeft, sCameraFile)
-        WritePrivateProfileString("SET", "brightness", Config.亮度值, sCameraFile)
-        WritePrivateProfileString("SET", "exposure", Config.曝光值, sCameraFile)
-        WritePrivateProfileString("SET", "AutoExposure", Config.是否自动曝光, sCameraFile)
-        WritePrivateProfileString("SET", "NameType", Config.命名方式, sCameraFile)
+        WritePrivateProfileString("SET", "RotateDir", Config.RotateDir, iniPath)
+        WritePrivateProfileString("SET", "isQrCheck", Config.isQrCheck, iniPath)
+        WritePrivateProfileString("SET", "PrintType", Config.PrintType, iniPath)
+        WritePrivateProfileString("SET", "isAddMark", Config.isAddMark, iniPath)
+        WritePrivateProfileString("SET", "isCheckDir", Config.isCheckDir, iniPath)
+        WritePrivateProfileString("SET", "PdfEncrypt", Config.PdfEncrypt, iniPath)
+        WritePrivateProfileString("SET", "addSound", Config.addSound, iniPath)
+        WritePrivateProfileString("SET", "IsAddTime", Config.是否添加时间, iniPath)
+        WritePrivateProfileString("SET", "secCamTop", Config.secCamTop, iniPath)
+        WritePrivateProfileString("SET", "secCamLeft", Config.secCamLeft, iniPath)
+        WritePrivateProfileString("SET", "brightness", Config.亮度值, iniPath)
+        WritePrivateProfileString("SET", "exposure", Config.曝光值, iniPath)
+        WritePrivateProfileString("SET", "AutoExposure", Config.是否自动曝光, iniPath)
+        WritePrivateProfileString("SET", "NameType", Config.命名方式, iniPath)
         ' An empty naming rule is written, and kept in memory, as the literal "NULL".
         If Config.命名规则 = "" Then
             Config.命名规则 = "NULL"
         End If
-        WritePrivateProfileString("SET", "NameRule", Config.命名规则, sCameraFile)
+        WritePrivateProfileString("SET", "NameRule", Config.命名规则, iniPath)
         ' An empty suffix becomes "0001" both in the file and in Config.
         If Config.命名后缀 = "" Then
             Config.命名后缀 = "0001"
         End If
-        WritePrivateProfileString("SET", "NameSuffix", Config.命名后缀, sCameraFile)
-        WritePrivateProfileString("SET", "iscorrect", Config.是否纠偏, sCameraFile)
-        WritePrivateProfileString("SET", "ismorecut", Config.是否多图裁剪, sCameraFile)
-        WritePrivateProfileString("SET", "DelBackCol", Config.isDelBackCol, sCameraFile)
-        WritePrivateProfileString("SET", "ImgQuality", Config.图像质量, sCameraFile)
-        WritePrivateProfileString("SET", "XDPI", Config.XDPI, sCameraFile)
-        WritePrivateProfileString("SET", "YDPI", Config.YDPI, sCameraFile)
-        WritePrivateProfileString("SET", "blackToWhite", Config.是否黑边补白, sCameraFile)
-        WritePrivateProfileString("SET", "quhui", Config.是否去灰, sCameraFile)
+        WritePrivateProfileString("SET", "NameSuffix", Config.命名后缀, iniPath)
+        WritePrivateProfileString("SET", "iscorrect", Config.是否纠偏, iniPath)
+        WritePrivateProfileString("SET", "ismorecut", Config.是否多图裁剪, iniPath)
+        WritePrivateProfileString("SET", "DelBackCol", Config.isDelBackCol, iniPath)
+        WritePrivateProfileString("SET", "ImgQuality", Config.图像质量, iniPath)
+        WritePrivateProfileString("SET", "XDPI", Config.XDPI, iniPath)
+        WritePrivateProfileString("SET", "YDPI", Config.YDPI, iniPath)
+        WritePrivateProfileString("SET", "blackToWhite", Config.是否黑边补白, iniPath)
+        WritePrivateProfileString("SET", "quhui", Config.是否去灰, iniPath)
     End Sub
 
     ''' <summary>
