@@ -117,10 +117,10 @@ Partial Public Class VelroTro
     ''' </summary>
     Private Sub changeSecCam()
         mySecCam.supportMode = GetCamFormat(mySecCam.id)
-        Dim ka As Integer = If(mySecCam.supportMode Mod 2 = 1, 1, If(mySecCam.supportMode = 4, 4, 2))
-        mySecCam.videoMode = If(ka = 1, 1, 0)
-        sImgWidth = GetCamPixWidths(mySecCam.id, ka)
-        sImgHeight = GetCamPixHeights(mySecCam.id, ka)
+        Dim formatIndex As Integer = If(mySecCam.supportMode Mod 2 = 1, 1, If(mySecCam.supportMode = 4, 4, 2))
+        mySecCam.videoMode = If(formatIndex = 1, 1, 0)
+        sImgWidth = GetCamPixWidths(mySecCam.id, formatIndex)
+        sImgHeight = GetCamPixHeights(mySecCam.id, formatIndex)
         If sImgWidth.Length = 0 Then Exit Sub
         iscomboboxchang2 = False
         ComboBox副头分辨率.Items.Clear()

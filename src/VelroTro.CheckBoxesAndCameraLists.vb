@@ -15,8 +15,8 @@ Partial Public Class VelroTro
     ''' </summary>
     Sub CheckAndOpenSecCam()
         ComboBox副摄像头.Items.Clear()
-        Dim sCameraCount, ka, z, haha As Integer
-        Dim pid(7), buf(2048) As Byte
+        Dim sCameraCount, formatIndex, lastCamera, camIndex As Integer
+        Dim buf(2048) As Byte
         Dim myName As String
         sCameraCount = CAMAPI_CameraCount()
         If sCameraCount <= 0 Then
@@ -24,10 +24,9 @@ Partial Public Class VelroTro
             Exit Sub
         End If
         CheckBox打开副摄像头.Enabled = True
-        z = sCameraCount - 1
-        For haha = 0 To z Step 1
-            CAMAPI_CameraName(haha, buf, 2048)
-            myName = ""
+        lastCamera = sCameraCount - 1
+        For camIndex = 0 To lastCamera Step 1
+            CAMAPI_CameraName(camIndex, buf, 2048)
             myName = System.Text.Encoding.GetEncoding("gb2312").GetString(buf, 0, Array.IndexOf(buf, CByte(0)))
             ComboBox副摄像头.Items.Add(myName)
         Next
@@ -56,32 +55,32 @@ Partial Public Class VelroTro
         mySecCam.supportMode = GetCamFormat(mySecCam.id)
         ' Modes 2, 4 and 6 use videoMode 0 with format index 2, 4 and 2; odd modes use videoMode 1
         ' with index 1. An unlisted mode keeps index 1 and leaves videoMode unchanged.
-        ka = 1
+        formatIndex = 1
         Select Case mySecCam.supportMode
             Case 1
                 mySecCam.videoMode = 1
-                ka = 1
+                formatIndex = 1
             Case 2
                 mySecCam.videoMode = 0
-                ka = 2
+                formatIndex = 2
             Case 3
                 mySecCam.videoMode = 1
-                ka = 1
+                formatIndex = 1
             Case 4
                 mySecCam.videoMode = 0
-                ka = 4
+                formatIndex = 4
             Case 5
                 mySecCam.videoMode = 1
-                ka = 1
+                formatIndex = 1
             Case 6
                 mySecCam.videoMode = 0
-                ka = 2
+                formatIndex = 2
             Case 7
                 mySecCam.videoMode = 1
-                ka = 1
+                formatIndex = 1
         End Select
-        sImgWidth = GetCamPixWidths(mySecCam.id, ka)
-        sImgHeight = GetCamPixHeights(mySecCam.id, ka)
+        sImgWidth = GetCamPixWidths(mySecCam.id, formatIndex)
+        sImgHeight = GetCamPixHeights(mySecCam.id, formatIndex)
         If sImgWidth Is Nothing Then Exit Sub
         Dim count As Integer
         Dim index As Integer
@@ -603,9 +602,7 @@ Partial Public Class VelroTro
             Exit Sub
         End If
 
-        Dim cyuntil As Integer
-        Dim backid As Integer
-        backid = myMainCam.id
+        Dim lastIndex As Integer
         myMainCam.id = ComboBox主摄像头.SelectedIndex
         myMainCam.supportMode = GetCamFormat(myMainCam.id)
         Dim j As Integer = 1
@@ -633,8 +630,8 @@ Partial Public Class VelroTro
         Dim maxint As Integer = mImgWidth(0)
         Dim index, maxindex As Integer
         maxindex = 0
-        cyuntil = mImgWidth.Length - 1
-        For index = 0 To cyuntil Step 1
+        lastIndex = mImgWidth.Length - 1
+        For index = 0 To lastIndex Step 1
             If maxint < mImgWidth(index) Then
                 maxint = mImgWidth(index)
                 maxindex = index
@@ -652,8 +649,8 @@ Partial Public Class VelroTro
         End If
         ' A 1600-wide camera's list is added only in the branch below, after its extra entry.
         If myMainCam.maxWidth <> 1600 Then
-            cyuntil = mImgWidth.Length - 1
-            For index = 0 To cyuntil Step 1
+            lastIndex = mImgWidth.Length - 1
+            For index = 0 To lastIndex Step 1
                 ComboBox主头分辨率.Items.Add(mImgWidth(index) & "*" & mImgHeight(index))
             Next
         End If
@@ -663,8 +660,8 @@ Partial Public Class VelroTro
             ' For a 1600-wide camera the list starts with a 2000*1600 entry and index 0 selects
             ' it.
             ComboBox主头分辨率.Items.Add(CStr(2000) & "*" & CStr(1600))
-            cyuntil = mImgWidth.Length - 1
-            For index = 0 To cyuntil Step 1
+            lastIndex = mImgWidth.Length - 1
+            For index = 0 To lastIndex Step 1
                 ComboBox主头分辨率.Items.Add(mImgWidth(index) & "*" & mImgHeight(index))
             Next
             ComboBox主头分辨率.SelectedIndex = 0 '选择最大值
@@ -679,13 +676,12 @@ Partial Public Class VelroTro
         End If
         ComboBox主摄像头.Items.Clear()
         ComboBox副摄像头.Items.Clear()
-        Dim j, cyuntil As Integer
-        Dim pid(7), buf(2048) As Byte
+        Dim j, lastIndex As Integer
+        Dim buf(2048) As Byte
         Dim myName As String
-        Dim z = count - 1
-        For j = 0 To z Step 1
+        Dim lastCamera = count - 1
+        For j = 0 To lastCamera Step 1
             CAMAPI_CameraName(j, buf, 2048)
-            myName = ""
             myName = System.Text.Encoding.GetEncoding("gb2312").GetString(buf, 0, Array.IndexOf(buf, CByte(0)))
             ComboBox主摄像头.Items.Add(myName)
         Next
@@ -731,9 +727,9 @@ Partial Public Class VelroTro
         Dim maxint As Integer = mImgWidth(0)
         Dim index, maxindex As Integer
         maxindex = 0
-        cyuntil = mImgWidth.Length - 1
+        lastIndex = mImgWidth.Length - 1
         ' Strict < keeps the first entry with the largest width.
-        For index = 0 To cyuntil Step 1
+        For index = 0 To lastIndex Step 1
             If maxint < mImgWidth(index) Then
                 maxint = mImgWidth(index)
                 maxindex = index
@@ -751,8 +747,8 @@ Partial Public Class VelroTro
         Dim str1, str2 As String
         str1 = Config.ResolutionStr.Substring(0, index1)
         str2 = Config.ResolutionStr.Substring(index1 + 1, Config.ResolutionStr.Length - index1 - 1)
-        cyuntil = mImgWidth.Length - 1
-        For index = 0 To cyuntil Step 1
+        lastIndex = mImgWidth.Length - 1
+        For index = 0 To lastIndex Step 1
             ' If the saved size is not offered, width, height and maxindex keep the largest width
             ' found above.
             If mImgWidth(index) = Val(str1) And mImgHeight(index) = Val(str2) Then
@@ -768,8 +764,8 @@ Partial Public Class VelroTro
             ComboBox主头分辨率.Items.Add(CStr(3672) & "*" & CStr(2856))
         End If
         If myMainCam.maxWidth <> 1600 Then
-            cyuntil = mImgWidth.Length - 1
-            For index = 0 To cyuntil Step 1
+            lastIndex = mImgWidth.Length - 1
+            For index = 0 To lastIndex Step 1
                 ComboBox主头分辨率.Items.Add(mImgWidth(index) & "*" & mImgHeight(index))
             Next
         End If
@@ -777,8 +773,8 @@ Partial Public Class VelroTro
             ComboBox主头分辨率.SelectedIndex = maxindex + 1
         ElseIf myMainCam.maxWidth = 1600 Then
             ComboBox主头分辨率.Items.Add(CStr(2000) & "*" & CStr(1600))
-            cyuntil = mImgWidth.Length - 1
-            For index = 0 To cyuntil Step 1
+            lastIndex = mImgWidth.Length - 1
+            For index = 0 To lastIndex Step 1
                 ComboBox主头分辨率.Items.Add(mImgWidth(index) & "*" & mImgHeight(index))
             Next
             ComboBox主头分辨率.SelectedIndex = 0 '选择最大值
