@@ -153,8 +153,8 @@ Partial Public Class VelroTro
         ' by the same ratio so both previews share one scale. For example, main 1600x1200 in an
         ' 800x500 panel gives ratios 2.4 and 2.0, so 2.4 is used, and a 640x480 secondary becomes
         ' 267x200.
-        Dim ratio1 As Double = CDbl(myMainCam.height) / CDbl(Panel11.Height)
-        Dim ratio2 As Double = CDbl(myMainCam.width) / CDbl(Panel11.Width)
+        Dim ratio1 As Double = myMainCam.height / Panel11.Height
+        Dim ratio2 As Double = myMainCam.width / Panel11.Width
         If (ratio1 < ratio2) Then
             ratio1 = ratio2
         End If
@@ -189,7 +189,7 @@ Partial Public Class VelroTro
     ''' their reference, as followUpPro does with CAM1_img.
     ''' </summary>
     Function ConfigWaterMark(ByVal mbmp As Bitmap) As Bitmap
-        Dim watermarkImg, tmpImg As Bitmap
+        Dim watermarkImg As Bitmap
         Dim myFont, myFont2 As Font
         Dim g As Graphics
         Dim strHeight, strWidth, strHeight2, strWidth2 As Integer
@@ -200,7 +200,6 @@ Partial Public Class VelroTro
         Dim fontname As String
         Dim nowTimeStr As String
         Dim loc2 As Point = New Point()
-        tmpImg = mbmp
         fontname = "宋体"
         fontColor = Color.Red
         ' An index outside 0 to 4 keeps 宋体. A colour index outside 0 to 5 keeps opaque red and
@@ -247,8 +246,8 @@ Partial Public Class VelroTro
         ' corner. With 0 the text sits 5 px from that corner; with 100 it sits at the left or top
         ' edge. For example, a 1000 px wide image with 200 px wide text and offsetX 50 gives 795 -
         ' 398 = 397.
-        loc.X = tmpImg.Width - strWidth - 5 - System.Math.Round(((tmpImg.Width - strWidth - 5) / 100) * mWaterMark.offsetX)
-        loc.Y = tmpImg.Height - strHeight - 5 - System.Math.Round(((tmpImg.Height - strHeight - 5) / 100) * mWaterMark.offsetY)
+        loc.X = mbmp.Width - strWidth - 5 - System.Math.Round(((mbmp.Width - strWidth - 5) / 100) * mWaterMark.offsetX)
+        loc.Y = mbmp.Height - strHeight - 5 - System.Math.Round(((mbmp.Height - strHeight - 5) / 100) * mWaterMark.offsetY)
         nowTimeStr = ""
         myFont2 = New Font(fontname, mWaterMark.fontsize)
         strWidth2 = 0
@@ -259,19 +258,19 @@ Partial Public Class VelroTro
             strWidth2 = size.Width
             size = TextRenderer.MeasureText(nowTimeStr, myFont2)
             strHeight2 = size.Height
-            loc2.X = tmpImg.Width - strWidth2 - 5 - System.Math.Round(((tmpImg.Width - strWidth2 - 5) / 100) * mWaterMark.offsetX)
+            loc2.X = mbmp.Width - strWidth2 - 5 - System.Math.Round(((mbmp.Width - strWidth2 - 5) / 100) * mWaterMark.offsetX)
             If mWaterMark.水印内容.Length <= 0 Then
-                loc2.Y = tmpImg.Height - strHeight2 - 5 - System.Math.Round(((tmpImg.Height - strHeight2 - 5) / 100) * mWaterMark.offsetY)
+                loc2.Y = mbmp.Height - strHeight2 - 5 - System.Math.Round(((mbmp.Height - strHeight2 - 5) / 100) * mWaterMark.offsetY)
             Else
-                loc.Y = tmpImg.Height - strHeight - strHeight2 - 2 - 5 - System.Math.Round(((tmpImg.Height - strHeight - strHeight2 - 2 - 5) / 100) * mWaterMark.offsetY)
+                loc.Y = mbmp.Height - strHeight - strHeight2 - 2 - 5 - System.Math.Round(((mbmp.Height - strHeight - strHeight2 - 2 - 5) / 100) * mWaterMark.offsetY)
                 loc2.Y = loc.Y + strHeight2 + 2
             End If
 
         End If
 
-        watermarkImg = New Bitmap(tmpImg.Width, tmpImg.Height, PixelFormat.Format24bppRgb)
+        watermarkImg = New Bitmap(mbmp.Width, mbmp.Height, PixelFormat.Format24bppRgb)
         g = Graphics.FromImage(watermarkImg)
-        g.DrawImage(tmpImg, 0, 0)
+        g.DrawImage(mbmp, 0, 0)
 
         g.DrawString(mWaterMark.水印内容, myFont, mySolidBrush, loc)
         ' When no time is added, nowTimeStr is empty and nothing visible is drawn.
@@ -280,9 +279,8 @@ Partial Public Class VelroTro
         myFont.Dispose()
         myFont2.Dispose()
         mySolidBrush.Dispose()
-        tmpImg.Dispose()
-        tmpImg = watermarkImg
-        Return tmpImg
+        mbmp.Dispose()
+        Return watermarkImg
     End Function
 
     Public Sub CopyToPrint(ByVal imgpath As String)
@@ -291,8 +289,7 @@ Partial Public Class VelroTro
         PrintDialog1.Document = PrintDocument1
         ' StandardPrintController prints without the progress dialog that PrintDocument shows by
         ' default.
-        Dim Preview As New Printing.StandardPrintController
-        PrintDocument1.PrintController = Preview
+        PrintDocument1.PrintController = New Printing.StandardPrintController
 
         PrintDocument1.Print() ' 开始打印 
     End Sub
@@ -452,22 +449,22 @@ Partial Public Class VelroTro
 
                 fileName = fileName & ".jpg"
                 fullFileName = Me.TextBox文件目录.Text & "\" & fileName
-                Dim jgpEncoder As System.Drawing.Imaging.EncoderParameters = New EncoderParameters()
-                jgpEncoder.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Quality, Config.图像质量)
+                Dim jpegParameters As System.Drawing.Imaging.EncoderParameters = New EncoderParameters()
+                jpegParameters.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Quality, Config.图像质量)
 
                 Dim ImageCodecInfos As System.Drawing.Imaging.ImageCodecInfo() = System.Drawing.Imaging.ImageCodecInfo.GetImageEncoders()
-                Dim jgpEncoder2 As System.Drawing.Imaging.ImageCodecInfo = Nothing
+                Dim jpegCodec As System.Drawing.Imaging.ImageCodecInfo = Nothing
                 Dim ImageCodecInfo As System.Drawing.Imaging.ImageCodecInfo
                 ' If several JPEG encoders are listed, the last one found is used.
                 For Each ImageCodecInfo In ImageCodecInfos
 
                     If (ImageCodecInfo.MimeType = "image/jpeg") Then
-                        jgpEncoder2 = ImageCodecInfo
+                        jpegCodec = ImageCodecInfo
                     End If
                 Next
 
-                If Not fullFileName = "" Or Not jgpEncoder2 Is Nothing Then
-                    CAM1_img.Save(fullFileName, jgpEncoder2, jgpEncoder)
+                If Not fullFileName = "" Or Not jpegCodec Is Nothing Then
+                    CAM1_img.Save(fullFileName, jpegCodec, jpegParameters)
 
                 End If
 
@@ -559,16 +556,15 @@ Partial Public Class VelroTro
     ''' 1000x1000 becomes 75x75 at x offset 12. The input bitmap is not disposed.
     ''' </summary>
     Private Function GenThumbnail(ByVal bmp As Bitmap) As Bitmap
-        Dim tmpbmp, thbmp As Bitmap
+        Dim thbmp As Bitmap
         Dim g As Graphics
 
-        tmpbmp = bmp
-        Dim originW As Integer = tmpbmp.Width
-        Dim originH As Integer = tmpbmp.Height
+        Dim originW As Integer = bmp.Width
+        Dim originH As Integer = bmp.Height
         Dim scaleWidth As Integer = 100
         Dim scaleHeight As Integer = 75
-        Dim offetX As Integer = 0
-        Dim offetY As Integer = 0
+        Dim offsetX As Integer = 0
+        Dim offsetY As Integer = 0
 
         If originW < 100 And originH < 75 Then
             scaleWidth = originW
@@ -583,17 +579,17 @@ Partial Public Class VelroTro
             End If
         End If
 
-        offetY = (75 - scaleHeight) / 2
-        offetX = (100 - scaleWidth) / 2
+        offsetY = (75 - scaleHeight) / 2
+        offsetX = (100 - scaleWidth) / 2
 
         thbmp = New Bitmap(100, 75)
         g = Graphics.FromImage(thbmp)
         g.Clear(Color.Transparent)
         g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
-        Dim rect1 As Rectangle = New Rectangle(offetX, offetY, scaleWidth, scaleHeight)
+        Dim rect1 As Rectangle = New Rectangle(offsetX, offsetY, scaleWidth, scaleHeight)
         Dim rect2 As Rectangle = New Rectangle(0, 0, originW, originH)
-        g.DrawImage(tmpbmp, rect1, rect2, GraphicsUnit.Pixel)
+        g.DrawImage(bmp, rect1, rect2, GraphicsUnit.Pixel)
         g.Dispose()
         Return thbmp
     End Function
@@ -688,7 +684,7 @@ Partial Public Class VelroTro
         ReDim barptr(1024)
         For j = 0 To 1023
 
-            barptr(j) = Convert.ToByte(0)
+            barptr(j) = 0
         Next
         skRecogBarcodeImage(imgptr, ww, hh, barptr)
         For j = 0 To 1023
@@ -720,57 +716,53 @@ Partial Public Class VelroTro
 
 
     Private Function GetCamCount() As Integer
-        Dim rvalue As Integer
-        rvalue = CAM_GetDevCount()
-        Return rvalue
+        Return CAM_GetDevCount()
     End Function
 
     Private Function GetCamFormat(ByVal id As Integer) As Integer
-        Dim rvalue As Integer
-        Dim fconts, mi, d, j As Integer
+        Dim formatCount, formatSum, lastFormat, j As Integer
         Dim buf(1023) As Byte
-        Dim buf2(1023) As Integer
+        Dim formats(1023) As Integer
 
-        ' buf2 is read as triples of format, width and height. Its 1024 entries hold at most 341
+        ' formats is read as triples of format, width and height. Its 1024 entries hold at most 341
         ' of them.
-        fconts = CAM_EnumFormat(id, buf2, buf)
-        d = 0
-        mi = 0
+        formatCount = CAM_EnumFormat(id, formats, buf)
+        lastFormat = 0
+        formatSum = 0
 
         ' Each format code is added once per run of equal codes, so the sum assumes entries are
         ' grouped by format.
-        For j = 0 To fconts * 3 - 1 Step 3
-            If (buf2(j) <> d) Then
-                mi = mi + buf2(j)
-                d = buf2(j)
+        For j = 0 To formatCount * 3 - 1 Step 3
+            If (formats(j) <> lastFormat) Then
+                formatSum = formatSum + formats(j)
+                lastFormat = formats(j)
             End If
         Next
-        rvalue = mi
-        Return rvalue
+        Return formatSum
     End Function
 
     Private Function GetCamPixHeights(ByVal id As Integer, ByVal format As Integer) As Integer()
         Dim rvalue() As Integer
 
-        Dim fconts, mi, d, j As Integer
+        Dim formatCount, filled, count, j As Integer
         Dim buf(1023) As Byte
-        Dim buf2(1023) As Integer
-        fconts = CAM_EnumFormat(id, buf2, buf)
-        d = 0
-        mi = 0
+        Dim formats(1023) As Integer
+        formatCount = CAM_EnumFormat(id, formats, buf)
+        count = 0
+        filled = 0
         ' Counts first, then fills. Entry i here pairs with entry i of GetCamPixWidths because
         ' both keep enumeration order. With no match the result is an empty array.
-        For j = 0 To fconts * 3 - 1 Step 3
-            If buf2(j) = format Then
-                d = d + 1
+        For j = 0 To formatCount * 3 - 1 Step 3
+            If formats(j) = format Then
+                count = count + 1
             End If
         Next
-        ReDim rvalue(0 To d - 1)
-        mi = 0
-        For j = 0 To fconts * 3 - 1 Step 3
-            If buf2(j) = format Then
-                rvalue(mi) = buf2(j + 2)
-                mi = mi + 1
+        ReDim rvalue(0 To count - 1)
+        filled = 0
+        For j = 0 To formatCount * 3 - 1 Step 3
+            If formats(j) = format Then
+                rvalue(filled) = formats(j + 2)
+                filled = filled + 1
             End If
         Next
 
@@ -779,24 +771,24 @@ Partial Public Class VelroTro
 
     Private Function GetCamPixWidths(ByVal id As Integer, ByVal format As Integer) As Integer()
         Dim rvalue() As Integer
-        Dim fconts, mi, d, j As Integer
+        Dim formatCount, filled, count, j As Integer
         Dim buf(1023) As Byte
-        Dim buf2(1023) As Integer
+        Dim formats(1023) As Integer
 
-        fconts = CAM_EnumFormat(id, buf2, buf)
-        d = 0
-        mi = 0
-        For j = 0 To fconts * 3 - 1 Step 3
-            If buf2(j) = format Then
-                d = d + 1
+        formatCount = CAM_EnumFormat(id, formats, buf)
+        count = 0
+        filled = 0
+        For j = 0 To formatCount * 3 - 1 Step 3
+            If formats(j) = format Then
+                count = count + 1
             End If
         Next
-        ReDim rvalue(0 To d - 1)
-        mi = 0
-        For j = 0 To fconts * 3 - 1 Step 3
-            If buf2(j) = format Then
-                rvalue(mi) = buf2(j + 1)
-                mi = mi + 1
+        ReDim rvalue(0 To count - 1)
+        filled = 0
+        For j = 0 To formatCount * 3 - 1 Step 3
+            If formats(j) = format Then
+                rvalue(filled) = formats(j + 1)
+                filled = filled + 1
             End If
         Next
         Return rvalue
