@@ -8,8 +8,8 @@ Partial Public Class VelroTro
     Dim takePhotoCount As Integer
 
     ''' <summary>
-    ''' Forty values, read as up to five outlines of four corners each. Outline jj uses entries
-    ''' (jj-1)*8 to (jj-1)*8+7.
+    ''' Forty values, read as up to five outlines of four corners each. Outline n uses entries
+    ''' (n-1)*8 to (n-1)*8+7.
     ''' </summary>
     Public return_val() As Integer    '纠偏后返回的坐标值
     Dim x_min, x_max, y_min, y_max As Integer    '裁剪矩形参数
@@ -37,7 +37,6 @@ Partial Public Class VelroTro
 
     Public isGetBmp As Boolean
     Private GetBmp As Bitmap
-    Dim xxptr As IntPtr
     Dim bm As Bitmap
 
     Dim mainBuf() As Byte
@@ -76,7 +75,6 @@ Partial Public Class VelroTro
         ' goflag stays False while a frame is handled and is set back to True at both exits. An
         ' exception escaping this method leaves it False.
         goflag = False
-        xxptr = imgptr
         If Me.WindowState = FormWindowState.Minimized Then
             goflag = True
             Exit Sub
@@ -125,20 +123,20 @@ Partial Public Class VelroTro
 
         ' With no frame pointer, all image work is skipped, but the last content of bm_All is
         ' still copied to the screen below.
-        If Not xxptr = 0 Then
+        If Not imgptr = 0 Then
             gr_All.Clear(Color.FromArgb(250, 250, 250))
             If Config.是否纠偏 = True Then
-                jiupian(xxptr, 图片宽度, 图片高度)
+                jiupian(imgptr, 图片宽度, 图片高度)
             End If
             If RoateCount = 0 Or RoateCount = 2 Then
                 ' The stride is 3 bytes per pixel with no padding. This constructor needs a stride
                 ' that is a multiple of 4, so the width must be a multiple of 4. bm reads its
-                ' pixels from xxptr, so that frame must stay valid until the DrawImage below.
+                ' pixels from imgptr, so that frame must stay valid until the DrawImage below.
                 If Not bm Is Nothing Then bm.Dispose()
-                bm = New Bitmap(ImgWidth, ImgHeight, 3 * ImgWidth, PixelFormat.Format24bppRgb, xxptr)
+                bm = New Bitmap(ImgWidth, ImgHeight, 3 * ImgWidth, PixelFormat.Format24bppRgb, imgptr)
             ElseIf RoateCount = 1 Or RoateCount = 3 Then
                 If Not bm Is Nothing Then bm.Dispose()
-                bm = New Bitmap(ImgHeight, ImgWidth, 3 * ImgHeight, PixelFormat.Format24bppRgb, xxptr)
+                bm = New Bitmap(ImgHeight, ImgWidth, 3 * ImgHeight, PixelFormat.Format24bppRgb, imgptr)
             End If
 
             If isGetBmp = True And isJoinTakePhoto = False Then
@@ -146,7 +144,7 @@ Partial Public Class VelroTro
                     ' ReDim gives upper bound n, so the buffer holds w*h*3+1 bytes. For 2048x1536
                     ' that is 9437184 bytes plus one.
                     ReDim quiseBuf(图片宽度 * 图片高度 * 3)
-                    qudiseData(xxptr, getptr(quiseBuf), 图片宽度, 图片高度)
+                    qudiseData(imgptr, getptr(quiseBuf), 图片宽度, 图片高度)
                     If CheckBox去灰.Checked = True Then
                         hgb_qudise(getptr(quiseBuf), 图片宽度, 图片高度, 30, 10, 30)
                     End If
@@ -170,21 +168,21 @@ Partial Public Class VelroTro
                     End If
 
                     If Config.命名方式 = 3 Then
-                        BarCodeStr = GetBarCode(xxptr, 图片宽度, 图片高度)
+                        BarCodeStr = GetBarCode(imgptr, 图片宽度, 图片高度)
                     End If
 
                     ' Start the worker only after GetBmp, mainBuf and BarCodeStr are set for this
                     ' frame, because TakePhoto runs on its own thread.
                     If isCut = False Then
-                        Dim DoFjTakePhoto As New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf TakePhoto))
-                        DoFjTakePhoto.Start()
+                        Dim takePhotoThread As New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf TakePhoto))
+                        takePhotoThread.Start()
                     End If
 
 
                 Else    '没有纠偏
                     If myMainCam.maxWidth = 3264 Then   '-----------------------3264--------------------------
                         ReDim quiseBuf(图片宽度 * 图片高度 * 3)
-                        qudiseData(xxptr, getptr(quiseBuf), 图片宽度, 图片高度)
+                        qudiseData(imgptr, getptr(quiseBuf), 图片宽度, 图片高度)
                         If CheckBox去灰.Checked = True Then
                             hgb_qudise(getptr(quiseBuf), 图片宽度, 图片高度, 30, 10, 30)
                         End If
@@ -192,12 +190,9 @@ Partial Public Class VelroTro
                         ' width and height are swapped. insertBuf must already hold 3672*2856*3 =
                         ' 31461696 bytes. The strides 11016 and 8568 are both multiples of 4.
                         If ComboBox主头分辨率.SelectedIndex = 0 Then    '3264*2856
-                            Dim cutDirect As Integer = 0
                             If RoateCount = 0 Or RoateCount = 2 Then
-                                cutDirect = 0
                                 ImageInsert(getptr(quiseBuf), insertBuf, 图片宽度, 图片高度, 3672, 2856)
                             ElseIf RoateCount = 1 Or RoateCount = 3 Then
-                                cutDirect = 1
                                 ImageInsert(getptr(quiseBuf), insertBuf, 图片宽度, 图片高度, 2856, 3672)
                             End If
 
@@ -227,7 +222,7 @@ Partial Public Class VelroTro
                     Else
                         If Not myMainCam.maxWidth = 1600 Then '-----------------------2k------------------------
                             ReDim quiseBuf(图片宽度 * 图片高度 * 3)
-                            qudiseData(xxptr, getptr(quiseBuf), 图片宽度, 图片高度)
+                            qudiseData(imgptr, getptr(quiseBuf), 图片宽度, 图片高度)
                             If CheckBox去灰.Checked = True Then
                                 hgb_qudise(getptr(quiseBuf), 图片宽度, 图片高度, 30, 10, 30)
                             End If
@@ -246,19 +241,16 @@ Partial Public Class VelroTro
                             End If
                         Else '--------------------1.3M---------------------------
                             ReDim quiseBuf(图片宽度 * 图片高度 * 3)
-                            qudiseData(xxptr, getptr(quiseBuf), 图片宽度, 图片高度)
+                            qudiseData(imgptr, getptr(quiseBuf), 图片宽度, 图片高度)
                             If CheckBox去灰.Checked = True Then
                                 hgb_qudise(getptr(quiseBuf), 图片宽度, 图片高度, 30, 10, 30)
                             End If
                             ' Index 0 produces a 2000x1600 output, so insertBuf needs 2000*1600*3
                             ' = 9600000 bytes. The strides 6000 and 4800 are multiples of 4.
                             If ComboBox主头分辨率.SelectedIndex = 0 Then    '2000*1600
-                                Dim cutDirect As Integer = 0
                                 If RoateCount = 0 Or RoateCount = 2 Then
-                                    cutDirect = 0
                                     ImageInsert(getptr(quiseBuf), insertBuf, 图片宽度, 图片高度, 2000, 1600)
                                 ElseIf RoateCount = 1 Or RoateCount = 3 Then
-                                    cutDirect = 1
                                     ImageInsert(getptr(quiseBuf), insertBuf, 图片宽度, 图片高度, 1600, 2000)
                                 End If
 
@@ -288,12 +280,12 @@ Partial Public Class VelroTro
                         End If
                     End If
                     If Config.命名方式 = 3 Then
-                        BarCodeStr = GetBarCode(xxptr, 图片宽度, 图片高度)
+                        BarCodeStr = GetBarCode(imgptr, 图片宽度, 图片高度)
                     End If
 
                     If isCut = False Then
-                        Dim DoFjTakePhoto As New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf TakePhoto))
-                        DoFjTakePhoto.Start()
+                        Dim takePhotoThread As New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf TakePhoto))
+                        takePhotoThread.Start()
                     End If
 
 
@@ -302,7 +294,7 @@ Partial Public Class VelroTro
                 isGetBmp = False
                 If isCut = True Then
                     ReDim quiseBuf(图片宽度 * 图片高度 * 3)
-                    qudiseData(xxptr, getptr(quiseBuf), 图片宽度, 图片高度)
+                    qudiseData(imgptr, getptr(quiseBuf), 图片宽度, 图片高度)
                     If CheckBox去灰.Checked = True Then
                         hgb_qudise(getptr(quiseBuf), 图片宽度, 图片高度, 30, 10, 30)
                     End If
@@ -312,15 +304,15 @@ Partial Public Class VelroTro
                         GetBmp = New Bitmap(ImgHeight, ImgWidth, 3 * ImgHeight, PixelFormat.Format24bppRgb, getptr(quiseBuf))
                     End If
                     If Not ComboBox颜色格式.SelectedIndex = 0 Then
-                        ' Here mainBuf is filled from the raw frame at xxptr, so the grey removal
+                        ' Here mainBuf is filled from the raw frame at imgptr, so the grey removal
                         ' above reaches only GetBmp.
-                        getbuf(mainBuf, xxptr, ImgWidth, ImgHeight)
+                        getbuf(mainBuf, imgptr, ImgWidth, ImgHeight)
                     End If
                     If ComboBox颜色格式.SelectedIndex = 0 And Config.isDelBackCol = True Then
-                        getbuf(mainBuf, xxptr, ImgWidth, ImgHeight)
+                        getbuf(mainBuf, imgptr, ImgWidth, ImgHeight)
                     End If
                     If Config.命名方式 = 3 Then
-                        BarCodeStr = GetBarCode(xxptr, 图片宽度, 图片高度)
+                        BarCodeStr = GetBarCode(imgptr, 图片宽度, 图片高度)
                     End If
                     Dim DoCutBitmap As New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf CutBitmap))
                     DoCutBitmap.Start()
@@ -332,7 +324,7 @@ Partial Public Class VelroTro
             If startWiseShoot = True Then
                 Dim length As Integer = ImgHeight * ImgWidth * 3
                 ReDim mainBuf(length)
-                getbuf(mainBuf, xxptr, ImgWidth, ImgHeight)
+                getbuf(mainBuf, imgptr, ImgWidth, ImgHeight)
                 startWiseShoot = False
             End If
             If Not bm Is Nothing Then
@@ -352,21 +344,21 @@ Partial Public Class VelroTro
                     End If
                     bm_缓存 = New Bitmap(Panel11.Width, Panel11.Height)
                     Using g As Graphics = Graphics.FromImage(bm_缓存)
-                        Dim iii As Integer
-                        Dim jj As Integer
+                        Dim outlineCount As Integer
+                        Dim outline As Integer
                         If Config.是否多图裁剪 = True Then
-                            iii = 5
+                            outlineCount = 5
                         Else
-                            iii = 1
+                            outlineCount = 1
                         End If
-                        For jj = 1 To iii Step 1
-                            getCutParameter(return_val, jj)
+                        For outline = 1 To outlineCount Step 1
+                            getCutParameter(return_val, outline)
                             ' Outlines of 20 pixels or less in either direction are not drawn.
                             If (x_max - x_min > 20) And (y_max - y_min > 20) Then
-                                g.DrawLine(myPen, return_val((jj - 1) * 8 + 0), return_val((jj - 1) * 8 + 1), return_val((jj - 1) * 8 + 2), return_val((jj - 1) * 8 + 3))
-                                g.DrawLine(myPen, return_val((jj - 1) * 8 + 2), return_val((jj - 1) * 8 + 3), return_val((jj - 1) * 8 + 4), return_val((jj - 1) * 8 + 5))
-                                g.DrawLine(myPen, return_val((jj - 1) * 8 + 4), return_val((jj - 1) * 8 + 5), return_val((jj - 1) * 8 + 6), return_val((jj - 1) * 8 + 7))
-                                g.DrawLine(myPen, return_val((jj - 1) * 8 + 6), return_val((jj - 1) * 8 + 7), return_val((jj - 1) * 8 + 0), return_val((jj - 1) * 8 + 1))
+                                g.DrawLine(myPen, return_val((outline - 1) * 8 + 0), return_val((outline - 1) * 8 + 1), return_val((outline - 1) * 8 + 2), return_val((outline - 1) * 8 + 3))
+                                g.DrawLine(myPen, return_val((outline - 1) * 8 + 2), return_val((outline - 1) * 8 + 3), return_val((outline - 1) * 8 + 4), return_val((outline - 1) * 8 + 5))
+                                g.DrawLine(myPen, return_val((outline - 1) * 8 + 4), return_val((outline - 1) * 8 + 5), return_val((outline - 1) * 8 + 6), return_val((outline - 1) * 8 + 7))
+                                g.DrawLine(myPen, return_val((outline - 1) * 8 + 6), return_val((outline - 1) * 8 + 7), return_val((outline - 1) * 8 + 0), return_val((outline - 1) * 8 + 1))
                             End If
                         Next
                         g.Dispose()
@@ -381,7 +373,7 @@ Partial Public Class VelroTro
 
         End If
         If isCut = True Then
-            ' This runs even when xxptr is 0. It reads a region a quarter of the image's size and
+            ' This runs even when imgptr is 0. It reads a region a quarter of the image's size and
             ' offset. A 2048x1536 image with start 400,0 reads 512x384 from 100,0.
             gr_All.DrawImage(bm_缓存, New Rectangle(lessx, lessy, drawWidth, drawHeight), New Rectangle(srcLeft / 4, srcTop / 4, 图片宽度 / 4, 图片高度 / 4), GraphicsUnit.Pixel)
         End If
