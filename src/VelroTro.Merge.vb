@@ -31,107 +31,107 @@ Partial Public Class VelroTro
         Dim fileNamePre As String
 
         If mergeDire <> 0 Then '如果是横向合并
-            Dim widthMetric = 0
+            Dim maxHeight = 0
             If mergeCount = 2 Then      '如果是两幅图像合并
-                If oneBmp.Height > widthMetric Then
-                    widthMetric = oneBmp.Height
+                If oneBmp.Height > maxHeight Then
+                    maxHeight = oneBmp.Height
                 End If
-                If twoBmp.Height > widthMetric Then
-                    widthMetric = twoBmp.Height
+                If twoBmp.Height > maxHeight Then
+                    maxHeight = twoBmp.Height
                 End If
-                tmpPage = New Bitmap(oneBmp.Width + twoBmp.Width, widthMetric) '按两幅图像的总宽度和最大页高创建空白画布  
+                tmpPage = New Bitmap(oneBmp.Width + twoBmp.Width, maxHeight) '按两幅图像的总宽度和最大页高创建空白画布  
                 Dim tmpGraphi As Graphics = Graphics.FromImage(tmpPage)
                 tmpGraphi.Clear(Color.White)
                 ' Each image is centred vertically on the tallest height. With heights 800 and
                 ' 600, the second image is drawn at y = 100.
-                tmpGraphi.DrawImage(oneBmp, 0, (widthMetric - oneBmp.Height) \ 2)
-                tmpGraphi.DrawImage(twoBmp, oneBmp.Width, (widthMetric - twoBmp.Height) \ 2)
+                tmpGraphi.DrawImage(oneBmp, 0, (maxHeight - oneBmp.Height) \ 2)
+                tmpGraphi.DrawImage(twoBmp, oneBmp.Width, (maxHeight - twoBmp.Height) \ 2)
                 tmpGraphi.Dispose()
             ElseIf mergeCount = 4 Then      '如果是四幅图像合并
-                If oneBmp.Height > widthMetric Then
-                    widthMetric = oneBmp.Height
+                If oneBmp.Height > maxHeight Then
+                    maxHeight = oneBmp.Height
                 End If
-                If twoBmp.Height > widthMetric Then
-                    widthMetric = twoBmp.Height
+                If twoBmp.Height > maxHeight Then
+                    maxHeight = twoBmp.Height
                 End If
-                If threeBmp.Height > widthMetric Then
-                    widthMetric = threeBmp.Height
+                If threeBmp.Height > maxHeight Then
+                    maxHeight = threeBmp.Height
                 End If
-                If fourBmp.Height > widthMetric Then
-                    widthMetric = fourBmp.Height
+                If fourBmp.Height > maxHeight Then
+                    maxHeight = fourBmp.Height
                 End If
-                tmpPage = New Bitmap(oneBmp.Width + twoBmp.Width + threeBmp.Width + fourBmp.Width, widthMetric) '按四幅图像的总宽度和最大页高创建空白画布  
+                tmpPage = New Bitmap(oneBmp.Width + twoBmp.Width + threeBmp.Width + fourBmp.Width, maxHeight) '按四幅图像的总宽度和最大页高创建空白画布  
                 Dim tmpGraphi As Graphics = Graphics.FromImage(tmpPage)
                 tmpGraphi.Clear(Color.White)
-                tmpGraphi.DrawImage(oneBmp, 0, (widthMetric - oneBmp.Height) \ 2)
-                tmpGraphi.DrawImage(twoBmp, oneBmp.Width, (widthMetric - twoBmp.Height) \ 2)
-                tmpGraphi.DrawImage(threeBmp, oneBmp.Width + twoBmp.Width, (widthMetric - threeBmp.Height) \ 2)
-                tmpGraphi.DrawImage(fourBmp, oneBmp.Width + twoBmp.Width + threeBmp.Width, (widthMetric - fourBmp.Height) \ 2)
+                tmpGraphi.DrawImage(oneBmp, 0, (maxHeight - oneBmp.Height) \ 2)
+                tmpGraphi.DrawImage(twoBmp, oneBmp.Width, (maxHeight - twoBmp.Height) \ 2)
+                tmpGraphi.DrawImage(threeBmp, oneBmp.Width + twoBmp.Width, (maxHeight - threeBmp.Height) \ 2)
+                tmpGraphi.DrawImage(fourBmp, oneBmp.Width + twoBmp.Width + threeBmp.Width, (maxHeight - fourBmp.Height) \ 2)
                 tmpGraphi.Dispose()
             End If
 
         Else   '如果是纵向合并
-            Dim widthMetric = 0
+            Dim maxWidth = 0
             If mergeCount = 2 Then
 
-                If oneBmp.Width > widthMetric Then
-                    widthMetric = oneBmp.Width
+                If oneBmp.Width > maxWidth Then
+                    maxWidth = oneBmp.Width
                 End If
-                If twoBmp.Width > widthMetric Then
-                    widthMetric = twoBmp.Width
+                If twoBmp.Width > maxWidth Then
+                    maxWidth = twoBmp.Width
                 End If
                 If CheckBox身份证.Checked Then '是身份证模式，按照间距来确定画布大小
 
                     ' In ID-card mode the canvas size comes only from the first image's width. For
                     ' example, a width of 1000 gives a 2450 x 3470 canvas.
-                    Dim zo As Integer = oneBmp.Width * 245 / 100
-                    Dim zl As Integer = oneBmp.Width * 347 / 100
+                    Dim canvasWidth As Integer = oneBmp.Width * 245 / 100
+                    Dim canvasHeight As Integer = oneBmp.Width * 347 / 100
                     ' Half the gap between the two images, scaled by the first image's height.
-                    ' With a height of 600 and a spacing entry of 2, jj is 120, so the gap is 240.
-                    ' CInt throws if the text box is not numeric.
-                    Dim jj As Integer = oneBmp.Height * CInt(TextBox身份证间距.Text) / 10
+                    ' With a height of 600 and a spacing entry of 2, halfGap is 120, so the gap is
+                    ' 240. CInt throws if the text box is not numeric.
+                    Dim halfGap As Integer = oneBmp.Height * CInt(TextBox身份证间距.Text) / 10
 
 
-                    tmpPage = New Bitmap(zo, zl) '按身份证比例创建空白画布
+                    tmpPage = New Bitmap(canvasWidth, canvasHeight) '按身份证比例创建空白画布
                     Dim tmpGraphi As Graphics = Graphics.FromImage(tmpPage)
                     tmpGraphi.Clear(Color.White)
 
-                    ' The first image ends jj above the canvas middle and the second starts jj
-                    ' below it, so the pair is centred around the middle.
-                    tmpGraphi.DrawImage(oneBmp, (zo - oneBmp.Width) \ 2, (zl \ 2 - oneBmp.Height - jj))
-                    tmpGraphi.DrawImage(twoBmp, (zo - twoBmp.Width) \ 2, (zl \ 2 + jj))
+                    ' The first image ends halfGap above the canvas middle and the second starts
+                    ' halfGap below it, so the pair is centred around the middle.
+                    tmpGraphi.DrawImage(oneBmp, (canvasWidth - oneBmp.Width) \ 2, (canvasHeight \ 2 - oneBmp.Height - halfGap))
+                    tmpGraphi.DrawImage(twoBmp, (canvasWidth - twoBmp.Width) \ 2, (canvasHeight \ 2 + halfGap))
                     tmpGraphi.Dispose()
 
                 Else '非身份证模式合并两个图像
-                    tmpPage = New Bitmap(widthMetric, oneBmp.Height + twoBmp.Height) '按最大页宽和两幅图像的总高度创建空白画布
+                    tmpPage = New Bitmap(maxWidth, oneBmp.Height + twoBmp.Height) '按最大页宽和两幅图像的总高度创建空白画布
                     Dim tmpGraphi As Graphics = Graphics.FromImage(tmpPage)
                     tmpGraphi.Clear(Color.White)
-                    tmpGraphi.DrawImage(oneBmp, (widthMetric - oneBmp.Width) \ 2, 0)
-                    tmpGraphi.DrawImage(twoBmp, (widthMetric - twoBmp.Width) \ 2, oneBmp.Height)
+                    tmpGraphi.DrawImage(oneBmp, (maxWidth - oneBmp.Width) \ 2, 0)
+                    tmpGraphi.DrawImage(twoBmp, (maxWidth - twoBmp.Width) \ 2, oneBmp.Height)
                     tmpGraphi.Dispose()
                 End If
             ElseIf mergeCount = 4 Then
-                If oneBmp.Width > widthMetric Then
-                    widthMetric = oneBmp.Width
+                If oneBmp.Width > maxWidth Then
+                    maxWidth = oneBmp.Width
                 End If
-                If twoBmp.Width > widthMetric Then
-                    widthMetric = twoBmp.Width
+                If twoBmp.Width > maxWidth Then
+                    maxWidth = twoBmp.Width
                 End If
-                If threeBmp.Width > widthMetric Then
-                    widthMetric = threeBmp.Width
+                If threeBmp.Width > maxWidth Then
+                    maxWidth = threeBmp.Width
                 End If
-                If fourBmp.Width > widthMetric Then
-                    widthMetric = fourBmp.Width
+                If fourBmp.Width > maxWidth Then
+                    maxWidth = fourBmp.Width
                 End If
-                tmpPage = New Bitmap(widthMetric, oneBmp.Height + twoBmp.Height + threeBmp.Height + fourBmp.Height) '按最大页宽和四幅图像的总高度创建空白画布
+                tmpPage = New Bitmap(maxWidth, oneBmp.Height + twoBmp.Height + threeBmp.Height + fourBmp.Height) '按最大页宽和四幅图像的总高度创建空白画布
                 Dim tmpGraphi As Graphics = Graphics.FromImage(tmpPage)
                 tmpGraphi.Clear(Color.White)
                 ' Each image is centred horizontally on the widest width and placed below the sum
                 ' of the heights above it.
-                tmpGraphi.DrawImage(oneBmp, (widthMetric - oneBmp.Width) \ 2, 0)
-                tmpGraphi.DrawImage(twoBmp, (widthMetric - twoBmp.Width) \ 2, oneBmp.Height)
-                tmpGraphi.DrawImage(threeBmp, (widthMetric - threeBmp.Width) \ 2, oneBmp.Height + twoBmp.Height)
-                tmpGraphi.DrawImage(fourBmp, (widthMetric - fourBmp.Width) \ 2, oneBmp.Height + twoBmp.Height + threeBmp.Height)
+                tmpGraphi.DrawImage(oneBmp, (maxWidth - oneBmp.Width) \ 2, 0)
+                tmpGraphi.DrawImage(twoBmp, (maxWidth - twoBmp.Width) \ 2, oneBmp.Height)
+                tmpGraphi.DrawImage(threeBmp, (maxWidth - threeBmp.Width) \ 2, oneBmp.Height + twoBmp.Height)
+                tmpGraphi.DrawImage(fourBmp, (maxWidth - fourBmp.Width) \ 2, oneBmp.Height + twoBmp.Height + threeBmp.Height)
                 tmpGraphi.Dispose()
             End If
         End If
