@@ -569,15 +569,14 @@ Partial Public Class VelroTro
                     If JoinInMainCam = 1 Then
                         ' The larger of the two camera-to-panel ratios is used as the scale from
                         ' panel coordinates to image pixels.
-                        Dim radio_W = CDbl(myMainCam.height) / Panel11.Height
-                        Dim radio_H = CDbl(myMainCam.width) / Panel11.Width
-                        Dim radio As Double = radio_W
-                        If radio_W < radio_H Then
-                            radio = radio_H
+                        Dim heightRatio = myMainCam.height / Panel11.Height
+                        Dim widthRatio = myMainCam.width / Panel11.Width
+                        Dim ratio As Double = heightRatio
+                        If heightRatio < widthRatio Then
+                            ratio = widthRatio
                         End If
-                        Dim bL_CAM_img As Bitmap = secIMG
-                        Dim bR_CAM_img As Bitmap = New Bitmap(CAM1_img.Width, CAM1_img.Height)
-                        Dim g As Graphics = Graphics.FromImage(bR_CAM_img)
+                        Dim joinedImg As Bitmap = New Bitmap(CAM1_img.Width, CAM1_img.Height)
+                        Dim g As Graphics = Graphics.FromImage(joinedImg)
                         g.DrawImage(CAM1_img, 0, 0)
                         Dim jw As Integer
                         Dim jh As Integer
@@ -598,12 +597,12 @@ Partial Public Class VelroTro
 
                         ' The second camera's form position is made relative to Panel11, corrected
                         ' for the shift, then scaled to image pixels.
-                        g.DrawImage(bL_CAM_img, CInt((Config.secCamLeft - Panel11.Left - jw) * radio), CInt((Config.secCamTop - Panel11.Top - jh) * radio))
+                        g.DrawImage(secIMG, CInt((Config.secCamLeft - Panel11.Left - jw) * ratio), CInt((Config.secCamTop - Panel11.Top - jh) * ratio))
                         g.Dispose()
 
                         ' The old frame is disposed only after it has been drawn into the new one.
                         Me.CAM1_img.Dispose()
-                        Me.CAM1_img = bR_CAM_img
+                        Me.CAM1_img = joinedImg
                         followUpPro()
                     ElseIf JoinInMainCam = 2 Then
                         主副图像合并函数(1)
@@ -622,8 +621,8 @@ Partial Public Class VelroTro
 
             If Config.addSound = 1 Then
                 ' The shutter sound plays only if snap.wav sits beside the executable.
-                If File.Exists(My.Application.Info.DirectoryPath.ToString + "\snap.wav") Then
-                    My.Computer.Audio.Play(My.Application.Info.DirectoryPath.ToString + "\snap.wav")
+                If File.Exists(My.Application.Info.DirectoryPath + "\snap.wav") Then
+                    My.Computer.Audio.Play(My.Application.Info.DirectoryPath + "\snap.wav")
                 End If
 
             End If

@@ -91,12 +91,10 @@ Partial Public Class VelroTro
 
     Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
         Dim item As ListViewItem
-        Dim NewCode As String
         ' Each selected item overwrites DocumentName, so the last selected file names the job; a
         ' single PDF in the selection cancels before the dialog opens.
         For Each item In ListView1.SelectedItems
-            NewCode = item.Name
-            PrintDocument1.DocumentName = NewCode
+            PrintDocument1.DocumentName = item.Name
             If Strings.Right(item.Text, 3).ToLower = "pdf" Then MsgBox("暂不支持PDF文件打印") : Exit Sub
         Next item
         PrintDialog1.Document = PrintDocument1
@@ -267,22 +265,18 @@ Partial Public Class VelroTro
         ' Opening is refused while multi-page PDF mode is on.
         If CheckBox多页PDF.Checked = True Then MsgBox("当前为多页PDF状态，如需预览请先停止多页PDF!") : Exit Sub
         For Each item As ListViewItem In ListView1.SelectedItems
-            Dim NewCode As String = item.Name
-            Dim nullstr As String = vbNullString
             ' A null verb runs the file's default action; 3 is SW_SHOWMAXIMIZED.
-            ShellExecute(0, nullstr, NewCode, nullstr, nullstr, 3)
+            ShellExecute(0, vbNullString, item.Name, vbNullString, vbNullString, 3)
         Next item
     End Sub
 
     Sub 打开主摄像头(sender As Object, e As EventArgs)
         Try
-            Dim intdex As Integer = OpenCamera(myMainCam.id, myMainCam.videoMode, myMainCam.width, myMainCam.height)
             ' OpenCamera returns 0 on success; any other result leaves isOpenMainCam unchanged,
             ' and an exception is shown.
-            If intdex <> 0 Then
+            If OpenCamera(myMainCam.id, myMainCam.videoMode, myMainCam.width, myMainCam.height) <> 0 Then
                 isChangeMainCam = False
                 isChangePix = False
-                isChangeMainCam = False
                 Exit Sub
             Else
                 isOpenMainCam = True
@@ -404,19 +398,18 @@ Partial Public Class VelroTro
     Private Sub 副头处理(ByVal imgptr As IntPtr, ByVal size As Integer)
         goflag2 = False
         If Timer3切换.Enabled = True Then goflag2 = True : Exit Sub
-        Dim IMGP As IntPtr = imgptr
         ' An IntPtr compared with Nothing tests for IntPtr.Zero, so an empty frame is skipped.
-        If IMGP = Nothing Then goflag2 = True : Exit Sub
+        If imgptr = Nothing Then goflag2 = True : Exit Sub
 
         ' The bitmap wraps the camera buffer in place, 3 bytes per pixel with a stride of width*3,
         ' so it is disposed before this routine returns and must not be kept past the frame.
-        Dim ImgSrc As Bitmap = New Bitmap(mySecCam.width, mySecCam.height, mySecCam.width * 3, Imaging.PixelFormat.Format24bppRgb, IMGP)
+        Dim ImgSrc As Bitmap = New Bitmap(mySecCam.width, mySecCam.height, mySecCam.width * 3, Imaging.PixelFormat.Format24bppRgb, imgptr)
 
         ' isJoinTakePhoto is a one-shot request: the frame is copied into secBuf and converted
         ' once, then the flag is cleared. Index 1 gives 8-bit gray, index 2 gray thresholded to
         ' black and white by otsu, any other index a 24-bit copy.
         If isJoinTakePhoto = True Then
-            getbuf(secBuf, IMGP, mySecCam.width, mySecCam.height)
+            getbuf(secBuf, imgptr, mySecCam.width, mySecCam.height)
             If ComboBox颜色格式.SelectedIndex = 1 Then
                 toGray8Bit(secBuf, mySecCam.width, mySecCam.height)
                 ' At 8bpp the stride equals the width, one byte per pixel; e.g. 640 wide gives 640
@@ -425,8 +418,8 @@ Partial Public Class VelroTro
                 secIMG.Palette = GetPalette() '#对bitmap去调色板
             ElseIf ComboBox颜色格式.SelectedIndex = 2 Then
                 toGray8Bit(secBuf, mySecCam.width, mySecCam.height)
-                Dim thread As Integer = otsu(secBuf, mySecCam.width, mySecCam.height, 0, 0, mySecCam.width, mySecCam.height)
-                toBlackWhite8Bit(secBuf, mySecCam.width, mySecCam.height, thread)
+                Dim threshold As Integer = otsu(secBuf, mySecCam.width, mySecCam.height, 0, 0, mySecCam.width, mySecCam.height)
+                toBlackWhite8Bit(secBuf, mySecCam.width, mySecCam.height, threshold)
                 secIMG = New Bitmap(mySecCam.width, mySecCam.height, mySecCam.width, Imaging.PixelFormat.Format8bppIndexed, getptr(secBuf))
                 secIMG.Palette = GetPalette() '#对bitmap去调色板
             Else
@@ -448,9 +441,9 @@ Partial Public Class VelroTro
             g.DrawImage(ImgSrc, 0, 0)
             g.Dispose()
             isGetSecBmp = False
-            getbuf(secBuf, IMGP, mySecCam.width, mySecCam.height)
-            Dim T1 As New System.Threading.Thread(AddressOf SecCamTakePhoto)
-            T1.Start()
+            getbuf(secBuf, imgptr, mySecCam.width, mySecCam.height)
+            Dim takePhotoThread As New System.Threading.Thread(AddressOf SecCamTakePhoto)
+            takePhotoThread.Start()
         End If
         If Not ImgSrc Is Nothing Then
             ' Every frame is drawn straight onto Panel10, stretched to the panel size whatever its
@@ -466,31 +459,31 @@ Partial Public Class VelroTro
     End Sub
 
     Private Sub 副头拍照()
-        Dim FB As Bitmap = secIMG
+        Dim secBmp As Bitmap = secIMG
         If ComboBox颜色格式.SelectedIndex = 1 Then
             toGray8Bit(secBuf, mySecCam.width, mySecCam.height)
             Dim mapbmp As New Bitmap(mySecCam.width, mySecCam.height, mySecCam.width, Imaging.PixelFormat.Format8bppIndexed, getptr(secBuf))
             mapbmp.Palette = GetPalette() '#对bitmap去调色板
-            FB = mapbmp.Clone
+            secBmp = mapbmp.Clone
             mapbmp.Dispose()
         ElseIf ComboBox颜色格式.SelectedIndex = 2 Then
             toGray8Bit(secBuf, mySecCam.width, mySecCam.height)
-            Dim thread As Integer = otsu(secBuf, mySecCam.width, mySecCam.height, 0, 0, mySecCam.width, mySecCam.height)
-            toBlackWhite8Bit(secBuf, mySecCam.width, mySecCam.height, thread)
+            Dim threshold As Integer = otsu(secBuf, mySecCam.width, mySecCam.height, 0, 0, mySecCam.width, mySecCam.height)
+            toBlackWhite8Bit(secBuf, mySecCam.width, mySecCam.height, threshold)
             Dim mapbmp As New Bitmap(mySecCam.width, mySecCam.height, mySecCam.width, Imaging.PixelFormat.Format8bppIndexed, getptr(secBuf))
             mapbmp.Palette = GetPalette() '#对bitmap去调色板
-            FB = mapbmp.Clone
+            secBmp = mapbmp.Clone
             mapbmp.Dispose()
         End If
 
 
         '加水印
-        If myMainCam.isWaterMark = True Then FB = ConfigWaterMark(FB)
+        If myMainCam.isWaterMark = True Then secBmp = ConfigWaterMark(secBmp)
 
         '开始处理文件名
         Dim Suffix As String = GetSuffix()
         Dim filename As String = ""
-        Dim framname As String = ""
+        Dim fullFileName As String = ""
         If Config.命名方式 = 1 Then
             If Config.命名规则 <> "" Then
                 filename = Config.命名规则 & "_" & Suffix
@@ -512,74 +505,74 @@ Partial Public Class VelroTro
                 filename = Format(Now(), "yyyyMMddHHmmss")
             End If
         ElseIf Config.命名方式 = 5 Then
-            Dim DStr As String = TextBox文件目录.Text & "\" & 当前日期
+            Dim dateFolder As String = TextBox文件目录.Text & "\" & 当前日期
             ' Mode 5 files go into a subfolder named by 当前日期, created on first use.
-            If Dir(DStr, FileAttribute.Directory) = "" Then MkDir(DStr)
+            If Dir(dateFolder, FileAttribute.Directory) = "" Then MkDir(dateFolder)
             filename = 当前日期 & "\" & Format(Now(), "yyyyMMddHHmmss")
         End If
         filename = 不重复名称(filename)
         ' The 140 DPI applies to what multiPDFpPro receives; every saved format resets it to
         ' Config.XDPI and Config.YDPI.
-        If FB Is Nothing = False Then FB.SetResolution(140, 140)
+        If secBmp Is Nothing = False Then secBmp.SetResolution(140, 140)
         ' When 保留素材 is off and multiPDFCombine is on, the capture only feeds the manual multi-page
         ' PDF and no file is written.
-        multiPDFpPro(filename, FB)      '处理手动多页PDF
+        multiPDFpPro(filename, secBmp)      '处理手动多页PDF
 
 
         '判定是否手动合并模式
-        If CheckBox保留素材.Checked = False And multiPDFCombine = True Then FB.Dispose() : CAM1_img.Dispose() : Exit Sub
+        If CheckBox保留素材.Checked = False And multiPDFCombine = True Then secBmp.Dispose() : CAM1_img.Dispose() : Exit Sub
 
         '开始判定文件类型
         If ComboBox文件类型.SelectedIndex = 1 Then
             ' Type indices are 0 bmp, 1 jpg, 2 tif, 3 pdf, 4 png, 5 gif; any other index writes no
             ' file.
             filename &= ".jpg"
-            framname = TextBox文件目录.Text & "\" & filename
-            FB.SetResolution(Config.XDPI, Config.YDPI)
-            FB.Save(framname, System.Drawing.Imaging.ImageFormat.Jpeg)
+            fullFileName = TextBox文件目录.Text & "\" & filename
+            secBmp.SetResolution(Config.XDPI, Config.YDPI)
+            secBmp.Save(fullFileName, System.Drawing.Imaging.ImageFormat.Jpeg)
         ElseIf ComboBox文件类型.SelectedIndex = 0 Then
             filename &= ".bmp"
-            framname = TextBox文件目录.Text & "\" & filename
-            FB.SetResolution(Config.XDPI, Config.YDPI)
-            FB.Save(framname, System.Drawing.Imaging.ImageFormat.Bmp)
+            fullFileName = TextBox文件目录.Text & "\" & filename
+            secBmp.SetResolution(Config.XDPI, Config.YDPI)
+            secBmp.Save(fullFileName, System.Drawing.Imaging.ImageFormat.Bmp)
         ElseIf ComboBox文件类型.SelectedIndex = 2 Then
             filename &= ".tif"
-            framname = TextBox文件目录.Text & "\" & filename
-            FB.SetResolution(Config.XDPI, Config.YDPI)
-            FB.Save(framname, System.Drawing.Imaging.ImageFormat.Tiff)
+            fullFileName = TextBox文件目录.Text & "\" & filename
+            secBmp.SetResolution(Config.XDPI, Config.YDPI)
+            secBmp.Save(fullFileName, System.Drawing.Imaging.ImageFormat.Tiff)
         ElseIf ComboBox文件类型.SelectedIndex = 3 Then
             filename &= ".pdf"
-            framname = TextBox文件目录.Text & "\" & filename
-            导出PDF函数(framname, FB)
-            PdfEncrypt(framname)
+            fullFileName = TextBox文件目录.Text & "\" & filename
+            导出PDF函数(fullFileName, secBmp)
+            PdfEncrypt(fullFileName)
         ElseIf ComboBox文件类型.SelectedIndex = 4 Then
             filename &= ".png"
-            framname = TextBox文件目录.Text & "\" & filename
-            FB.SetResolution(Config.XDPI, Config.YDPI)
-            FB.Save(framname, System.Drawing.Imaging.ImageFormat.Png)
+            fullFileName = TextBox文件目录.Text & "\" & filename
+            secBmp.SetResolution(Config.XDPI, Config.YDPI)
+            secBmp.Save(fullFileName, System.Drawing.Imaging.ImageFormat.Png)
         ElseIf ComboBox文件类型.SelectedIndex = 5 Then
             filename &= ".gif"
-            framname = TextBox文件目录.Text & "\" & filename
-            FB.SetResolution(Config.XDPI, Config.YDPI)
-            FB.Save(framname, System.Drawing.Imaging.ImageFormat.Gif)
+            fullFileName = TextBox文件目录.Text & "\" & filename
+            secBmp.SetResolution(Config.XDPI, Config.YDPI)
+            secBmp.Save(fullFileName, System.Drawing.Imaging.ImageFormat.Gif)
         End If
 
 
         Try
-            Dim b As Bitmap = GenThumbnail(FB)
+            Dim b As Bitmap = GenThumbnail(secBmp)
             ImageList1.Images.Add(b)
             If Config.命名方式 = 5 Then filename = Replace(filename, 当前日期 & "\", "")
             ListView1.Items.Add(filename, ListView1.Items.Count)
             ' The item's Name holds the full path that open, copy and print use; Text is only the
             ' display name.
-            ListView1.Items(ListView1.Items.Count - 1).Name = framname
+            ListView1.Items(ListView1.Items.Count - 1).Name = fullFileName
             ListView1.Items(ListView1.Items.Count - 1).EnsureVisible()  '滚动滑块到底部
             ' The suffix advances only after the file is listed; an exception above skips the
             ' advance.
             UpdateSuffix()
         Catch ex As Exception
         End Try
-        FB.Dispose()
+        secBmp.Dispose()
 
 
     End Sub
