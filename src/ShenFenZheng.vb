@@ -9,10 +9,10 @@ Public Class ShenFenZheng
     End Sub
 
     ''' <summary>
-    ''' Enter (key value 13) sets VelroTro.isGetBmp.
+    ''' Enter sets VelroTro.isGetBmp.
     ''' </summary>
     Private Sub Scan_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        If e.KeyValue = 13 Then
+        If e.KeyValue = Keys.Enter Then
             VelroTro.isGetBmp = True
         End If
     End Sub

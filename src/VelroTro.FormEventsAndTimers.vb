@@ -18,8 +18,8 @@ Partial Public Class VelroTro
         ' Mono's label-edit box of the file list is a control of the form, so its keys come here
         ' too (on Windows the list's own edit box keeps them): they rename, they do not capture.
         If ListView1.Contains(ActiveControl) Then Exit Sub
-        ' KeyValue 123 is F12 and 13 is Enter, so either key requests a capture.
-        If e.KeyValue = 123 Or e.KeyValue = 13 Then
+        ' Either key requests a capture.
+        If e.KeyValue = Keys.F12 Or e.KeyValue = Keys.Enter Then
             If JoinInMainCam = 1 Then SuitableSize()
             If isSFZshoot Then
                 ' In ID-card mode, an SFZ_out.jpg still in the application folder blocks a new
@@ -324,17 +324,15 @@ Partial Public Class VelroTro
                 If count <> allCamCount Then
                     ComboBox主摄像头.Items.Clear()
                     ComboBox副摄像头.Items.Clear()
-                    Dim FriendlyName As Byte() = New Byte(7) {}
-                    Dim FriendlyNameUTF As Byte() = New Byte(2048) {}
+                    Dim nameBuf As Byte() = New Byte(2048) {}
                     For i As Integer = 0 To count - 1
                         ' The buffer holds 2049 bytes (indices 0 to 2048), and 2048 is passed as
                         ' its length, so the last byte stays 0. Names are decoded as GB2312 up to
                         ' their closing 0.
-                        CAMAPI_CameraName(i, FriendlyNameUTF, 2048)
-                        Dim tempStr As String = ""
-                        tempStr = System.Text.Encoding.GetEncoding("gb2312").GetString(FriendlyNameUTF, 0, Array.IndexOf(FriendlyNameUTF, CByte(0)))
-                        ComboBox主摄像头.Items.Add(tempStr)
-                        ComboBox副摄像头.Items.Add(tempStr)
+                        CAMAPI_CameraName(i, nameBuf, 2048)
+                        Dim cameraName As String = System.Text.Encoding.GetEncoding("gb2312").GetString(nameBuf, 0, Array.IndexOf(nameBuf, CByte(0)))
+                        ComboBox主摄像头.Items.Add(cameraName)
+                        ComboBox副摄像头.Items.Add(cameraName)
                     Next
                     allCamCount = count
                     myMainCam.id = 0
@@ -397,13 +395,11 @@ Partial Public Class VelroTro
             Dim ispass As Boolean = 判断PID是否通过(myMainCam.id)
             If ispass Then
                 Try
-                    Dim Re As Integer = OpenCamera(myMainCam.id, myMainCam.videoMode, myMainCam.width, myMainCam.height)
                     ' A nonzero return is a failure. The timer stays enabled, so the next tick
                     ' still reaches step 3 and resets.
-                    If Re <> 0 Then
+                    If OpenCamera(myMainCam.id, myMainCam.videoMode, myMainCam.width, myMainCam.height) <> 0 Then
                         isChangeMainCam = False
                         isChangePix = False
-                        isChangeMainCam = False
                         Exit Sub
                     End If
                     isOpenMainCam = True
@@ -429,10 +425,9 @@ Partial Public Class VelroTro
             Dim ispass As Boolean = 判断PID是否通过(mySecCam.id)
             If ispass Then
                 Try
-                    Dim Re As Integer = OpenCamera2(mySecCam.id, mySecCam.videoMode, mySecCam.width, mySecCam.height)
                     ' On failure, the first listed resolution with at most 307200 pixels is used,
                     ' or index 0 if none qualifies. Panel10 is not resized on this path.
-                    If Re <> 0 Then
+                    If OpenCamera2(mySecCam.id, mySecCam.videoMode, mySecCam.width, mySecCam.height) <> 0 Then
                         Dim index As Integer = 0
                         For i As Integer = 0 To sImgWidth.Length - 1
                             If sImgWidth(i) * sImgHeight(i) <= 307200 Then

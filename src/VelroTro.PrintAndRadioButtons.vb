@@ -467,15 +467,15 @@ Partial Public Class VelroTro
 
                 Dim str As String
                 str = value.ToString.Substring(0, i + 1)
-                Dim isha As Boolean = False
+                Dim driveFound As Boolean = False
                 Dim s() As String = System.IO.Directory.GetLogicalDrives
                 For i = 0 To s.Length - 1
                     If s(i) = str Then
-                        isha = True
+                        driveFound = True
                         Exit For
                     End If
                 Next
-                If isha Then
+                If driveFound Then
                     TextBox文件目录.Text = value.ToString
                 Else
                     TextBox文件目录.Text = savefolder

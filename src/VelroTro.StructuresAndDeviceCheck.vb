@@ -230,9 +230,9 @@ Partial Public Class VelroTro
                 strPath = TextBox文件目录.Text & "\" + strFileName
                 ' Held as Long so the Long overload of EncoderParameter is chosen; the config
                 ' comment lists 80, 50 and 40.
-                Dim tnum As Long = Config.图像质量
+                Dim quality As Long = Config.图像质量
                 Dim myEncoderParameters As New EncoderParameters()
-                Dim myEncoderParameter As New EncoderParameter(System.Drawing.Imaging.Encoder.Quality, tnum)   '图片质量
+                Dim myEncoderParameter As New EncoderParameter(System.Drawing.Imaging.Encoder.Quality, quality)   '图片质量
                 myEncoderParameters.Param(0) = myEncoderParameter
                 Dim myImageCodecInfo As ImageCodecInfo
                 Dim jgpEncoder As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()   '查找系统中已安装的所有图形编码解码器
@@ -341,8 +341,8 @@ Partial Public Class VelroTro
         Dim h As Integer = mbmp.Height
         ' A pixel counts as content when its gray is above 60; a line stops after more than 5 such
         ' pixels. num is not reset on dark pixels, so they need not be adjacent.
-        Dim tmp As Integer = 60
-        Dim val As Integer = 5
+        Dim grayThreshold As Integer = 60
+        Dim brightLimit As Integer = 5
         Dim row As Long, col As Long, Row1 As Long, Col1 As Long
         ' Holds one triple (stop, line, side 0 top, 1 left, 2 bottom, 3 right) per scanned line,
         ' 2*(w+h) triples in all.
@@ -370,7 +370,7 @@ Partial Public Class VelroTro
                 gray = (red * 3 + green * 6 + blue) / 10
                 ' A column with no content records h-4, so rows 0 to h-5 are painted.
                 If row = h - 1 Then
-                    arr(cnt) = row - val + 2
+                    arr(cnt) = row - brightLimit + 2
                     cnt = cnt + 1
                     arr(cnt) = col
                     cnt = cnt + 1
@@ -378,12 +378,12 @@ Partial Public Class VelroTro
                     cnt = cnt + 1
                     Exit For
                 End If
-                If gray > tmp Then
+                If gray > grayThreshold Then
                     num = num + 1
-                    If num > val Then
+                    If num > brightLimit Then
                         ' The stop is 3 rows above the sixth bright pixel: if rows 100 to 105 are
                         ' bright, pt is 102 and rows 0 to 101 are painted.
-                        arr(cnt) = row - val + 2
+                        arr(cnt) = row - brightLimit + 2
                         cnt = cnt + 1
                         arr(cnt) = col
                         cnt = cnt + 1
@@ -403,7 +403,7 @@ Partial Public Class VelroTro
                 red = rgbValue(row * stride + col * 3 + 2)
                 gray = (red * 3 + green * 6 + blue) / 10
                 If col = w - 1 Then
-                    arr(cnt) = col - val + 2
+                    arr(cnt) = col - brightLimit + 2
                     cnt = cnt + 1
                     arr(cnt) = row
                     cnt = cnt + 1
@@ -411,10 +411,10 @@ Partial Public Class VelroTro
                     cnt = cnt + 1
                     Exit For
                 End If
-                If gray > tmp Then
+                If gray > grayThreshold Then
                     num = num + 1
-                    If num > val Then
-                        arr(cnt) = col - val + 2
+                    If num > brightLimit Then
+                        arr(cnt) = col - brightLimit + 2
                         cnt = cnt + 1
                         arr(cnt) = row
                         cnt = cnt + 1
@@ -434,7 +434,7 @@ Partial Public Class VelroTro
                 red = rgbValue(row * stride + col * 3 + 2)
                 gray = (red * 3 + green * 6 + blue) / 10
                 If row = 0 Then
-                    arr(cnt) = row + val - 2
+                    arr(cnt) = row + brightLimit - 2
                     cnt = cnt + 1
                     arr(cnt) = col
                     cnt = cnt + 1
@@ -442,12 +442,12 @@ Partial Public Class VelroTro
                     cnt = cnt + 1
                     Exit For
                 End If
-                If gray > tmp Then
+                If gray > grayThreshold Then
                     num = num + 1
-                    If num > val Then
+                    If num > brightLimit Then
                         ' Mirrors the top scan: the stop is 3 rows below the hit, and everything
                         ' from there to the bottom edge is painted.
-                        arr(cnt) = row + val - 2
+                        arr(cnt) = row + brightLimit - 2
                         cnt = cnt + 1
                         arr(cnt) = col
                         cnt = cnt + 1
@@ -467,7 +467,7 @@ Partial Public Class VelroTro
                 red = rgbValue(row * stride + col * 3 + 2)
                 gray = (red * 3 + green * 6 + blue) / 10
                 If col = 0 Then
-                    arr(cnt) = col + val - 2
+                    arr(cnt) = col + brightLimit - 2
                     cnt = cnt + 1
                     arr(cnt) = row
                     cnt = cnt + 1
@@ -475,10 +475,10 @@ Partial Public Class VelroTro
                     cnt = cnt + 1
                     Exit For
                 End If
-                If gray > tmp Then
+                If gray > grayThreshold Then
                     num = num + 1
-                    If num > val Then
-                        arr(cnt) = col + val - 2
+                    If num > brightLimit Then
+                        arr(cnt) = col + brightLimit - 2
                         cnt = cnt + 1
                         arr(cnt) = row
                         cnt = cnt + 1
