@@ -87,7 +87,7 @@ Partial Public Class VelroTro
         End If
         Dim tempPath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\tempxx.jpg"
         Dim parameters As New EncoderParameters()
-        parameters.Param(0) = New EncoderParameter(Encoder.Quality, CLng(Config.图像质量))
+        parameters.Param(0) = New EncoderParameter(Encoder.Quality, Config.图像质量)
         bmp.Save(tempPath, ImageCodecInfo.GetImageEncoders().Last(Function(c) c.MimeType = "image/jpeg"), parameters)
         pdf_addPage(System.Text.Encoding.GetEncoding("gb2312").GetBytes(tempPath))
         File.Delete(tempPath)

@@ -645,7 +645,7 @@ Partial Public Class VelroTro
         ' For a 3264-wide camera an extra 3672*2856 entry goes first, so every camera resolution
         ' sits one place later in the list than in mImgWidth.
         If myMainCam.maxWidth = 3264 Then
-            ComboBox主头分辨率.Items.Add(CStr(3672) & "*" & CStr(2856))
+            ComboBox主头分辨率.Items.Add("3672*2856")
         End If
         ' A 1600-wide camera's list is added only in the branch below, after its extra entry.
         If myMainCam.maxWidth <> 1600 Then
@@ -659,7 +659,7 @@ Partial Public Class VelroTro
         ElseIf myMainCam.maxWidth = 1600 Then
             ' For a 1600-wide camera the list starts with a 2000*1600 entry and index 0 selects
             ' it.
-            ComboBox主头分辨率.Items.Add(CStr(2000) & "*" & CStr(1600))
+            ComboBox主头分辨率.Items.Add("2000*1600")
             lastIndex = mImgWidth.Length - 1
             For index = 0 To lastIndex Step 1
                 ComboBox主头分辨率.Items.Add(mImgWidth(index) & "*" & mImgHeight(index))
@@ -761,7 +761,7 @@ Partial Public Class VelroTro
         ' The list order here must match the selection below: the 3264 case selects maxindex + 1
         ' because of the extra first entry.
         If myMainCam.maxWidth = 3264 Then
-            ComboBox主头分辨率.Items.Add(CStr(3672) & "*" & CStr(2856))
+            ComboBox主头分辨率.Items.Add("3672*2856")
         End If
         If myMainCam.maxWidth <> 1600 Then
             lastIndex = mImgWidth.Length - 1
@@ -772,7 +772,7 @@ Partial Public Class VelroTro
         If myMainCam.maxWidth = 3264 Then
             ComboBox主头分辨率.SelectedIndex = maxindex + 1
         ElseIf myMainCam.maxWidth = 1600 Then
-            ComboBox主头分辨率.Items.Add(CStr(2000) & "*" & CStr(1600))
+            ComboBox主头分辨率.Items.Add("2000*1600")
             lastIndex = mImgWidth.Length - 1
             For index = 0 To lastIndex Step 1
                 ComboBox主头分辨率.Items.Add(mImgWidth(index) & "*" & mImgHeight(index))
