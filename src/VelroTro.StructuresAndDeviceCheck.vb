@@ -235,10 +235,10 @@ Partial Public Class VelroTro
                 Dim myEncoderParameter As New EncoderParameter(System.Drawing.Imaging.Encoder.Quality, quality)   '图片质量
                 myEncoderParameters.Param(0) = myEncoderParameter
                 Dim myImageCodecInfo As ImageCodecInfo
-                Dim jgpEncoder As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()   '查找系统中已安装的所有图形编码解码器
+                Dim encoders As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()   '查找系统中已安装的所有图形编码解码器
                 myImageCodecInfo = Nothing
                 ' If more than one encoder reports image/jpeg, the last one found is used.
-                For Each enc As ImageCodecInfo In jgpEncoder    '查找“标识符类型”为image/jpeg类型的那一个
+                For Each enc As ImageCodecInfo In encoders    '查找“标识符类型”为image/jpeg类型的那一个
                     If enc.MimeType = "image/jpeg" Then
                         myImageCodecInfo = enc
                     End If
