@@ -21,8 +21,8 @@ Partial Public Class VelroTro
     ''' <summary>
     ''' Joins the captured bitmaps into one page, names it, saves it and lists a thumbnail.
     ''' mergeCount must be 2 or 4, and every bitmap it counts must be set. Otherwise tmpPage stays
-    ''' Nothing. All four source bitmaps are disposed before the method returns, so each call needs
-    ''' freshly captured images.
+    ''' Nothing. The source bitmaps are disposed before the method returns, but for those that the
+    ''' merge or ID-card window still shows, so each call needs freshly captured images.
     ''' </summary>
     Public Sub 图像合并函数()   '选择执行是横向合并或纵向合并
         '////////////////////////////////
@@ -220,19 +220,19 @@ Partial Public Class VelroTro
         If CheckBox保留素材.Checked = False And multiPDFCombine Then
             tmpPage.Dispose()
 
-            If oneBmp IsNot Nothing Then
+            If oneBmp IsNot Nothing AndAlso Not 窗口显示中(oneBmp) Then
                 oneBmp.Dispose()
             End If
 
-            If twoBmp IsNot Nothing Then
+            If twoBmp IsNot Nothing AndAlso Not 窗口显示中(twoBmp) Then
                 twoBmp.Dispose()
             End If
 
-            If threeBmp IsNot Nothing Then
+            If threeBmp IsNot Nothing AndAlso Not 窗口显示中(threeBmp) Then
                 threeBmp.Dispose()
             End If
 
-            If fourBmp IsNot Nothing Then
+            If fourBmp IsNot Nothing AndAlso Not 窗口显示中(fourBmp) Then
                 fourBmp.Dispose()
             End If
             Exit Sub
@@ -327,19 +327,19 @@ Partial Public Class VelroTro
 
         tmpPage.Dispose()
 
-        If oneBmp IsNot Nothing Then
+        If oneBmp IsNot Nothing AndAlso Not 窗口显示中(oneBmp) Then
             oneBmp.Dispose()
         End If
 
-        If twoBmp IsNot Nothing Then
+        If twoBmp IsNot Nothing AndAlso Not 窗口显示中(twoBmp) Then
             twoBmp.Dispose()
         End If
 
-        If threeBmp IsNot Nothing Then
+        If threeBmp IsNot Nothing AndAlso Not 窗口显示中(threeBmp) Then
             threeBmp.Dispose()
         End If
 
-        If fourBmp IsNot Nothing Then
+        If fourBmp IsNot Nothing AndAlso Not 窗口显示中(fourBmp) Then
             fourBmp.Dispose()
         End If
 
@@ -347,6 +347,17 @@ Partial Public Class VelroTro
         UpdateSuffix()
 
     End Sub
+
+    ''' <summary>
+    ''' True while the merge window shows bmp as the last shot, or the ID-card window as a side;
+    ''' 合并拍照 disposes it when the next set replaces it.
+    ''' </summary>
+    Function 窗口显示中(ByVal bmp As Bitmap) As Boolean
+        If CheckBox图像合并.Checked Then
+            Return bmp Is ImagesJoin.PictureBox1.BackgroundImage
+        End If
+        Return bmp Is ShenFenZheng.PictureBox1.BackgroundImage Or bmp Is ShenFenZheng.PictureBox2.BackgroundImage
+    End Function
 
     Private BarCodeStr As String   '从扫描到的条码
     Public Config As configObject '配置的实例化 

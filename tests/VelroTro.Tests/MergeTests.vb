@@ -27,6 +27,17 @@ Public Class MergeTests
         Return app.Capture()
     End Function
 
+    ''' <summary>Paints the window's pictures, as they repaint when the window is uncovered.</summary>
+    Private Sub Repaint(window As Func(Of Form))
+        app.OnUi(Sub()
+                     For Each box As PictureBox In window().Controls.OfType(Of PictureBox)()
+                         Using shot As New Bitmap(box.Width, box.Height)
+                             box.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
+                         End Using
+                     Next
+                 End Sub)
+    End Sub
+
     <Fact>
     Public Sub TwoShotsVerticalAndFourHorizontalGiveOnePageInOrder()
         app.OnUi(Sub()
@@ -43,6 +54,7 @@ Public Class MergeTests
             Assert.Equal(Color.Blue.ToArgb(), img.GetPixel(640, 1440).ToArgb())
         End Using
         AppFixture.WaitFor(Function() app.OnUi(joinLabel) = "合并完成")
+        Repaint(Function() Global.VelroTro.My.MyProject.Forms.ImagesJoin)
         app.OnUi(Sub()
                      app.Form.CheckBoxFour.Checked = True
                      app.Form.CheckBox水平.Checked = True
@@ -89,5 +101,6 @@ Public Class MergeTests
             Assert.Equal(Color.White.ToArgb(), columnAt(middle + 60).ToArgb())
         End Using
         AppFixture.WaitFor(Function() app.OnUi(idLabel) = "身份证拍摄完成")
+        Repaint(Function() Global.VelroTro.My.MyProject.Forms.ShenFenZheng)
     End Sub
 End Class
